@@ -585,7 +585,7 @@ Partial Public Class ComPorts
                 Case "sc"
                     Process_SC_Message(rt)
                 Case "c"
-                    Process_CS_Message(rt)
+                    Process_C_Message(rt)
                 Case "d"
                     Process_FD_Message(rt)
                 Case "df"
@@ -614,6 +614,8 @@ Partial Public Class ComPorts
                     Process_READ_Message(rt)
                 Case "f"
                     Process_F_Message(rt)
+                Case "ta"
+                    Process_TA_Message(rt)
             End Select
         End If
     End Function

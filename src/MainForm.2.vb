@@ -318,7 +318,7 @@ Partial Public Class MainForm
         Else
         End If
     End Sub
-    Private Sub GasMixtureToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GasMixtureToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GasMixtureToolStripMenuItem.Click
         Dim I As Integer
 
         ' The flag is set before the port check, so it is raised even when the port is already
