@@ -26,6 +26,9 @@ Public Class DataLog_Panel : Inherits TaskPanelBase
         Me.DescriptionTextBox.Text = "Reads the program set point: each step's set point, its time in seconds and whether it is used."
         Me.GroupBox2.Text = "Program Set Point"
         Me.ExececuteMethodButton.Visible = False
+        For Each button As RadioButton In New RadioButton() {RadioButton1, RadioButton2, RadioButton3, RadioButton4}
+            button.AutoSize = True
+        Next
         RadioButton1.Text = "Enabled"
         RadioButton2.Text = "Disabled"
         RadioButton2.Left = 90

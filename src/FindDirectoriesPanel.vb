@@ -19,7 +19,7 @@ Public Class FindDirectoriesPanel : Inherits TaskPanelBase
     Public Sub New()
         MyBase.New()
         Me.DescriptionTextBox.Text = "Reads the flow units, the flow conditions and the user defined unit."
-        Me.GroupBox2.Text = "Measuring Units & K-Factors"
+        Me.GroupBox2.Text = "Measuring Units && K-Factors"
         Me.ExececuteMethodButton.Visible = False
         cmbVolUnits.DropDownStyle = ComboBoxStyle.DropDownList
         cmbVolUnits.Items.AddRange(New Object() {"%FS", "ml/sec", "ml/min", "ml/hr", "ml/day", "litr/sec", "litr/min", "litr/hr", "litr/day", "m^3/sec", "m^3/min", "m^3/hr", "m^3/day", "f^3/sec", "f^3/min", "f^3/hr", "f^3/day", "gal/sec", "gal/min", "gal/hr", "gal/day", "USER"})

@@ -105,6 +105,7 @@ Public Class LTCalibration
         EELoadActive = True
         cmdStartStop.Text = "Stop Update"
         cmdStartStop.Enabled = False
+        InitializeTable()
         GetLinTable()
         If (cmbVolUnits.Items.Count = 0) Then
             cmbVolUnits.Items.AddRange(New Object() {"%FS", "ml/sec", "ml/min", "ml/hr", "ml/day", "litr/sec", "litr/min", "litr/hr", "litr/day", "m^3/sec", "m^3/min", "m^3/hr", "m^3/day", "f^3/sec", "f^3/min", "f^3/hr", "f^3/day", "gal/sec", "gal/min", "gal/hr", "gal/day", "gram/sec", "gram/min", "gram/hr", "gram/day", "kg/sec", "kg/min", "kg/hr", "kg/day", "lb/sec", "lb/min", "lb/hr", "lb/day", "Mton/min", "Mton/hr", "Igal/sec", "Igal/min", "Igal/hr", "Igal/day", "MilL/min", "MilL/hr", "MilL/day", "bbl/sec", "bbl/min", "bbl/hr", "bbl/day", "USER"})
@@ -131,6 +132,34 @@ Public Class LTCalibration
         End If
 
     End Sub
+    ''' <summary>
+    ''' Creates the 11 rows of the table: the row's choice button, its %F.S. point, its adjusted
+    ''' value and the EE addresses that hold the two.
+    ''' </summary>
+    Private Sub InitializeTable()
+        TableLayoutPanel1.SuspendLayout()
+        TableLayoutPanel1.Controls.Clear()
+        For indx As Integer = 0 To 10
+            rdButton(indx) = New RadioButton
+            rdButton(indx).AutoSize = True
+            AddHandler rdButton(indx).Click, AddressOf RadioButton_Click
+            txtPFS(indx) = New TextBox
+            txtPFS(indx).Enabled = False
+            AddHandler txtPFS(indx).KeyPress, AddressOf PFSTextBox_KeyPress
+            txtFreqVal(indx) = New TextBox
+            txtFreqVal(indx).Enabled = False
+            AddHandler txtFreqVal(indx).KeyPress, AddressOf FreqTextBox_KeyPress
+            labels(indx) = New Label
+            labels(indx).AutoSize = True
+            labels(indx).Text = (118 - indx * 2) & "/" & (119 - indx * 2)
+            TableLayoutPanel1.Controls.Add(rdButton(indx), 0, indx)
+            TableLayoutPanel1.Controls.Add(txtPFS(indx), 1, indx)
+            TableLayoutPanel1.Controls.Add(txtFreqVal(indx), 2, indx)
+            TableLayoutPanel1.Controls.Add(labels(indx), 3, indx)
+        Next
+        TableLayoutPanel1.ResumeLayout()
+    End Sub
+
     Friend Function GetLinTable() As Integer
         Dim errCode As Integer = 0
         Dim indx As Integer

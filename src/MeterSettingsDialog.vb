@@ -48,6 +48,7 @@ Public Class MeterSettingsDialog
         TreeView1.Nodes(0).Nodes(8).Nodes.Add("System Events Latch Register")
         TreeView1.Nodes(0).Nodes.Add("Local Display")
         TreeView1.Nodes(0).Nodes.Add("Program Set Point")
+        TreeView1.Nodes(0).Nodes.Add("Temperature Alarm")
 
         TreeView1.EndUpdate()
     End Sub
@@ -115,6 +116,10 @@ Public Class MeterSettingsDialog
         ElseIf strText = "Program Set Point" Then
             SplitContainer1.Panel2.Controls.Clear()
             SplitContainer1.Panel2.Controls.Add(DataLog_Panel.GetInstance())
+
+        ElseIf strText = "Temperature Alarm" Then
+            SplitContainer1.Panel2.Controls.Clear()
+            SplitContainer1.Panel2.Controls.Add(TempAlarmPanel.GetInstance())
 
         End If
 

@@ -23,9 +23,10 @@ Public Class TaskPanelBase
         'DescriptionTextBox
         '
         Me.DescriptionTextBox.Location = New System.Drawing.Point(3, 3)
+        Me.DescriptionTextBox.Multiline = True
         Me.DescriptionTextBox.Name = "DescriptionTextBox"
         Me.DescriptionTextBox.ReadOnly = True
-        Me.DescriptionTextBox.Size = New System.Drawing.Size(361, 20)
+        Me.DescriptionTextBox.Size = New System.Drawing.Size(361, 67)
         Me.DescriptionTextBox.TabStop = False
         '
         'MethodNameLabel
@@ -102,7 +103,7 @@ Public Class TaskPanelBase
         lbl.AutoSize = True
         lbl.Location = New System.Drawing.Point(10, nextRowTop + 3)
         lbl.Text = caption
-        ctl.Location = New System.Drawing.Point(180, nextRowTop)
+        ctl.Location = New System.Drawing.Point(210, nextRowTop)
         If TypeOf ctl Is System.Windows.Forms.Label Then ctl.AutoSize = True
         GroupBox2.Controls.Add(lbl)
         GroupBox2.Controls.Add(ctl)

@@ -56,7 +56,11 @@ Public Class FlowDevice
         For i As Integer = 0 To 15
             ProgramSteps(i) = CStr(i * 5) & ",60"
         Next
-        LogEvent(11)
+        ' The device has been switched on every morning of the last days, and now.
+        For day As Integer = 3 To 1 Step -1
+            LogEvent(11, DateTime.Today.AddDays(-day).AddHours(7))
+        Next
+        LogEvent(11, DateTime.Now)
     End Sub
 
     ''' <summary>
@@ -159,7 +163,7 @@ Public Class FlowDevice
             If TotalMode(i) = "E" Then
                 Dim before As Double = TotalValue(i)
                 TotalValue(i) += Flow() * minutes
-                If before < TotalLimit(i) And TotalValue(i) >= TotalLimit(i) Then LogEvent(4 + i)
+                If before < TotalLimit(i) And TotalValue(i) >= TotalLimit(i) Then LogEvent(4 + i, DateTime.Now)
             End If
         Next
         percent = Flow() / FullScale * 100.0
@@ -170,7 +174,7 @@ Public Class FlowDevice
         ElseIf percent < LowLimit Then
             reading = "L"
         End If
-        If reading <> AlarmReading And (reading = "H" Or reading = "L") Then LogEvent(If(reading = "H", 1, 2))
+        If reading <> AlarmReading And (reading = "H" Or reading = "L") Then LogEvent(If(reading = "H", 1, 2), DateTime.Now)
         AlarmReading = reading
     End Sub
 
@@ -183,8 +187,8 @@ Public Class FlowDevice
         Return bits.ToString("X4")
     End Function
 
-    Private Sub LogEvent(ByVal code As Integer)
-        If Events.Count < 512 Then Events.Add(DateTime.Now.ToString("MM/dd/yy HH:mm:ss") & " EV:" & Events.Count & ":" & code)
+    Private Sub LogEvent(ByVal code As Integer, ByVal time As DateTime)
+        If Events.Count < 512 Then Events.Add(time.ToString("MM/dd/yy HH:mm:ss") & " EV:" & Events.Count & ":" & code)
     End Sub
 
     Private Function AnswerAlarm(ByVal args() As String, ByVal value As String) As String
@@ -287,14 +291,14 @@ Public Class FlowDevice
 
     ''' <summary>
     ''' Register 0 is the analog input's converter reading, "ADC:channel,counts,volts". After
-    ''' "write,4,..." starts a conditioning test, the first ten reads see the full-scale signal and
+    ''' "write,4,..." starts a conditioning test, the first nine reads see the full-scale signal and
     ''' the later ones the zero signal, as the operator applies them when the program asks.
     ''' </summary>
     Private Function AnswerRead(ByVal register As Integer) As String
         Dim counts As Integer
         If register <> 0 Then Return "R" & register & ":0"
         AnalogReads += 1
-        If AnalogReads <= 10 Then counts = 4000 + Noise.Next(-5, 6) Else counts = 100 + Noise.Next(-5, 6)
+        If AnalogReads <= 9 Then counts = 4000 + Noise.Next(-5, 6) Else counts = 100 + Noise.Next(-5, 6)
         Return "ADC:1," & counts & "," & Fmt(counts / 800.0)
     End Function
 End Class
