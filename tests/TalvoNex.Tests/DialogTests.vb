@@ -1,0 +1,146 @@
+''' <summary>
+''' Jobs 14 to 16: the analog I/O calibration, the events log and the linearization table,
+''' opened from the main window's menu.
+''' </summary>
+<Collection("Program")>
+Public Class DialogTests
+    Private ReadOnly Bench As Bench
+    Private ReadOnly Form As MainForm
+
+    Public Sub New(ByVal bench As Bench)
+        Me.Bench = bench
+        Form = bench.Form
+    End Sub
+
+    Private Function Dialog(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    <Fact>
+    Public Sub AnalogCalibrationSequencesRunToTheirEnd()
+        Bench.ReadCurrent(1)
+        Bench.Ui(Sub() Form.AnalogCalToolStripMenuItem.PerformClick())
+        ' The first run only reads the input and output types.
+        Bench.Post(Sub() Dialog(Of AnalogOutCalDialog)().btnStartCal1.PerformClick())
+        Bench.AnswerBox(DialogResult.OK)
+        Bench.WaitFor(Function() Dialog(Of AnalogOutCalDialog)().btnStartCal1.Enabled, "the input type")
+        Bench.Post(Sub() Dialog(Of AnalogOutCalDialog)().btnStartCal1.PerformClick())
+        Assert.Contains("Apply 5.0 Vdc", Bench.AnswerBox(DialogResult.OK))
+        Assert.Contains("Apply 0.0 Vdc", Bench.AnswerBox(DialogResult.OK))
+        Assert.Contains("Input calibration has been completed", Bench.AnswerBox(DialogResult.OK))
+        Bench.AnswerBox(DialogResult.OK)
+        Assert.InRange(Bench.Ui(Function() Val(Dialog(Of AnalogOutCalDialog)().lblSpanC1.Text)), 3990, 4010)
+        Assert.InRange(Bench.Ui(Function() Val(Dialog(Of AnalogOutCalDialog)().lblOffsetC1.Text)), 90, 110)
+        Bench.WaitFor(Function() Form.txtMonitor.Text.Contains("!01,MW:58"), "the input calibration written")
+
+        Bench.Ui(Sub() Dialog(Of AnalogOutCalDialog)().TabControl1.SelectedTab = Dialog(Of AnalogOutCalDialog)().TabPage2)
+        Bench.Post(Sub() Dialog(Of AnalogOutCalDialog)().Button2.PerformClick())
+        Assert.Contains("connected to AmpMeter", Bench.AnswerBox(DialogResult.OK))
+        Bench.AnswerBox(DialogResult.OK, "19.9")
+        Bench.AnswerBox(DialogResult.OK, "4.1")
+        Assert.Contains("Output calibration has been completed", Bench.AnswerBox(DialogResult.OK))
+        Bench.AnswerBox(DialogResult.OK)
+        Bench.WaitFor(Function() Form.txtMonitor.Text.Contains("!01,MW:50"), "the output calibration written", 40)
+
+        Bench.Ui(Sub()
+                     Dialog(Of AnalogOutCalDialog)().TabControl1.SelectedTab = Dialog(Of AnalogOutCalDialog)().TabPage1
+                     Dialog(Of AnalogOutCalDialog)().cmdTest1.PerformClick()
+                 End Sub)
+        Bench.WaitFor(Function() Val(Dialog(Of AnalogOutCalDialog)().lblInputEU.Text) = Val(ComPorts.allPiDevices(0).SetPoint), "the F reply, the controller's flow at its set point")
+        Bench.Ui(Sub() Dialog(Of AnalogOutCalDialog)().Button1.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub EventsLogLoadsAndPrintsTheDevicesRecords()
+        Bench.ReadCurrent(1)
+        Bench.Ui(Sub() Form.EventsLogToolStripMenuItem.PerformClick())
+        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().NumericUpDown2.Value >= 3, "the SLS reply")
+        Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button3.PerformClick())
+        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().EL_Loaded And ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, "the events")
+        Dim lines As String() = Bench.Ui(Function() Dialog(Of EL_FromEE)().TextBox1.Lines)
+        Assert.Equal("0", lines(0).Split(vbTab(0))(0))
+        Assert.EndsWith(vbTab & "11" & vbTab & "POWER ON EVENT", lines(3))
+        Dim pdfs As Integer = PrintedFiles()
+        Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button4.PerformClick())
+        Bench.WaitFor(Function() PrintedFiles() > pdfs, "the printed log", 60)
+        Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button2.PerformClick())
+    End Sub
+
+    Private Shared Function PrintedFiles() As Integer
+        Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        If Not IO.Directory.Exists(folder) Then Return 0
+        Return IO.Directory.GetFiles(folder, "*.pdf").Length
+    End Function
+
+    <Fact>
+    Public Sub EventsLogTakesEmptySlotsOnlyWhenAllDataIsAsked()
+        Bench.ReadCurrent(1)
+        Bench.Ui(Sub() Form.EventsLogToolStripMenuItem.PerformClick())
+        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().NumericUpDown2.Value >= 3, "the SLS reply")
+        For Each allData As Boolean In {False, True}
+            Bench.Ui(Sub()
+                         Dim log As EL_FromEE = Dialog(Of EL_FromEE)()
+                         log.NumericUpDown1.Value = 100
+                         log.NumericUpDown2.Value = 101
+                         log.RadioButton2.Checked = allData
+                         log.RadioButton1.Checked = Not allData
+                         log.Button3.PerformClick()
+                     End Sub)
+            Bench.WaitFor(Function() Dialog(Of EL_FromEE)().EL_Loaded And ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, "the slots")
+            Assert.Equal(If(allData, "100" & vbTab & vbTab & vbTab & vbTab & "EMPTY" & vbCrLf & "101" & vbTab & vbTab & vbTab & vbTab & "EMPTY" & vbCrLf, ""), Bench.Ui(Function() Dialog(Of EL_FromEE)().TextBox1.Text))
+        Next
+        Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button2.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub LinearizationTableLoadsAndWritesAPoint()
+        Bench.ReadCurrent(2)
+        Bench.Ui(Sub() Form.LinTableToolStripMenuItem.PerformClick())
+        Bench.WaitFor(Function() Not Dialog(Of LTCalibration)().EELoadActive, "the 22 points")
+        Assert.Equal("100.0", Bench.Ui(Function() Dialog(Of LTCalibration)().txtPFS(10).Text))
+        Bench.Ui(Sub()
+                     Dim table As LTCalibration = Dialog(Of LTCalibration)()
+                     table.rdButton(3).PerformClick()
+                     table.txtPFS(3).Text = "35"
+                     table.PFSTextBox_KeyPress(table.txtPFS(3), New KeyPressEventArgs(ChrW(13)))
+                     table.RadioButton1.Checked = True
+                     table.cmbVolUnits.SelectedItem = "gal/min"
+                 End Sub)
+        Bench.WaitFor(Function() ComPorts.allGiDevices(1).VolFlowUnits = "gal/min" And ComPorts.allGiDevices(1).PWM_FlowLinearizer = "E", "the U and SCL replies")
+        Bench.WaitFor(Function() Dialog(Of LTCalibration)().TextBox1.Text = ComPorts.allPiDevices(1).VolFlow, "the flow monitor")
+        Bench.Ui(Sub()
+                     Dialog(Of LTCalibration)().cmbVolUnits.SelectedItem = "litr/min"
+                     Dialog(Of LTCalibration)().Button1.PerformClick()
+                     Form.LinTableToolStripMenuItem.PerformClick()
+                 End Sub)
+        Bench.WaitFor(Function() Not Dialog(Of LTCalibration)().EELoadActive, "the 22 points again")
+        Assert.Equal("35.0", Bench.Ui(Function() Dialog(Of LTCalibration)().txtPFS(3).Text))
+        Bench.Ui(Sub() Dialog(Of LTCalibration)().Button1.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub LinearizationEntriesGoToTheirRowsAddressesWithinRange()
+        Bench.ReadCurrent(2)
+        Bench.Ui(Sub() Form.LinTableToolStripMenuItem.PerformClick())
+        Bench.WaitFor(Function() Not Dialog(Of LTCalibration)().EELoadActive, "the 22 points")
+        Dim queued As String() = Bench.Ui(Function()
+                                              Dim table As LTCalibration = Dialog(Of LTCalibration)()
+                                              Dim first As Integer = ComPorts.TxQueueTailIndex
+                                              table.rdButton(0).PerformClick()
+                                              table.txtFreqVal(0).Text = "110"
+                                              table.FreqTextBox_KeyPress(table.txtFreqVal(0), New KeyPressEventArgs(ChrW(13)))
+                                              table.rdButton(9).PerformClick()
+                                              table.txtPFS(9).Text = "90"
+                                              table.PFSTextBox_KeyPress(table.txtPFS(9), New KeyPressEventArgs(ChrW(13)))
+                                              Return ComPorts.TxQueue.Skip(first).Take(ComPorts.TxQueueTailIndex - first).ToArray()
+                                          End Function)
+        Assert.Equal({"mw,119,1.1", "mw,100,0.9"}, queued)
+        Assert.False(Bench.Ui(Function() Dialog(Of LTCalibration)().txtPFS(0).Enabled Or Dialog(Of LTCalibration)().txtPFS(10).Enabled))
+        Bench.Ui(Sub() Dialog(Of LTCalibration)().txtPFS(9).Text = "100.5")
+        Bench.Post(Sub() Dialog(Of LTCalibration)().PFSTextBox_KeyPress(Nothing, New KeyPressEventArgs(ChrW(13))))
+        Assert.StartsWith("PFS Value is out of the range [0-100.0] %F.S.: 100.5", Bench.AnswerBox(DialogResult.OK))
+        Bench.WaitFor(Function() Form.txtMonitor.Text.Contains("!02,MW:100"), "the written point")
+        Assert.DoesNotContain("mw,100,1.005", Bench.Ui(Function() Form.txtMonitor.Text))
+        Bench.Ui(Sub() Dialog(Of LTCalibration)().Button1.PerformClick())
+    End Sub
+End Class

@@ -1,0 +1,138 @@
+''' <summary>
+''' Jobs 11 to 13, the device settings dialog, and the reply parsers that its panels rest on.
+''' </summary>
+<Collection("Program")>
+Public Class SettingsTests
+    Private ReadOnly Bench As Bench
+    Private ReadOnly Form As MainForm
+
+    Public Sub New(ByVal bench As Bench)
+        Me.Bench = bench
+        Form = bench.Form
+    End Sub
+
+    <Fact>
+    Public Sub TreeNodesShowTheirPanelsWithTheDevicesValues()
+        Bench.ReadCurrent(1)
+        Bench.ShowSettingsNode("General Info")
+        Bench.WaitFor(Function() CopyFilePanel.GetInstance.lblModelNumber.Text = "TNX-FC-100-01" And CopyFilePanel.GetInstance.lblFlowingFluid.Text = "Air", "the general info")
+        Bench.ShowSettingsNode("Totalizer #2")
+        Bench.WaitFor(Function() Total2Panel.GetInstance.txtAlarmLFL.Text = "5000.000" And Total2Panel.GetInstance.lblToalReading.Text.StartsWith("+"), "totalizer #2")
+        Bench.ShowSettingsNode("System Events Register")
+        Bench.WaitFor(Function() AER_Panel.GetInstance.Ulabels(11).Text = "X" And AER_Panel.GetInstance.Ulabels(0).Text = "O", "the events register")
+        Bench.ShowSettingsNode("Pulse Output")
+        Assert.IsType(Of PulseOutput)(Bench.ShownPanel())
+    End Sub
+
+    <Fact>
+    Public Sub PanelIsFilledFromAReplyOnlyWhileItIsOpen()
+        Bench.ReadCurrent(1)
+        Bench.Ui(Sub() ComPorts.SendComandToTxQueue("l,c"))
+        Bench.WaitFor(Function() ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, "the LC reply")
+        Assert.Null(LCD_Panel.panelInstance)
+        Bench.ShowSettingsNode("Local Display")
+        Bench.WaitFor(Function() LCD_Panel.GetInstance.NumLCDContrast.Value = 128 And LCD_Panel.GetInstance.chkMask(3).Checked, "the local display")
+    End Sub
+
+    <Fact>
+    Public Sub GeneralSettingsWritesWhatChanged()
+        Bench.ReadCurrent(5)
+        Bench.ShowSettingsNode("General Settings")
+        Bench.WaitFor(Function() FUC_Panel.GetInstance.RadioButton2.Checked And FUC_Panel.GetInstance.TextBox2P.Text = "FIC-05", "the general settings")
+        Bench.Ui(Sub()
+                     FUC_Panel.GetInstance.RadioButton1.Checked = True
+                     FUC_Panel.GetInstance.TextBox3P.Text = "40"
+                     FUC_Panel.GetInstance.ExececuteMethodButton.PerformClick()
+                 End Sub)
+        Bench.WaitFor(Function() ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, "the writes")
+        Bench.Ui(Sub()
+                     FUC_Panel.GetInstance.RadioButton2.Checked = True
+                     FUC_Panel.GetInstance.TextBox3P.Text = ""
+                     FUC_Panel.GetInstance.ResetValuesButton.PerformClick()
+                 End Sub)
+        Bench.WaitFor(Function() FUC_Panel.GetInstance.RadioButton1.Checked And FUC_Panel.GetInstance.TextBox3P.Text = "40", "the device's new settings")
+        Assert.Equal("M", ComPorts.allGiDevices(4).DeviceFunction)
+        Assert.False(Bench.Ui(Function() FUC_Panel.GetInstance.TextBox3P.Enabled))
+
+        Bench.Ui(Sub() FUC_Panel.GetInstance.TextBox3P.Text = "150")
+        Bench.Post(Sub() FUC_Panel.GetInstance.ExececuteMethodButton.PerformClick())
+        Assert.StartsWith("Set Point Value is out of the range [0.0-150.0] %FS: 150", Bench.AnswerBox(DialogResult.OK))
+        Bench.Ui(Sub()
+                     FUC_Panel.GetInstance.RadioButton2.Checked = True
+                     FUC_Panel.GetInstance.TextBox3P.Text = "40"
+                     FUC_Panel.GetInstance.ExececuteMethodButton.PerformClick()
+                 End Sub)
+        Bench.WaitFor(Function() ComPorts.allGiDevices(4).DeviceFunction = "C" And ComPorts.TxQueueTailIndex = 0, "the controller function back")
+        Assert.DoesNotContain("mw,34,1.5", Bench.Ui(Function() Form.txtMonitor.Text))
+    End Sub
+
+    <Fact>
+    Public Sub TemperatureAlarmReadsAndWritesItsLimits()
+        Bench.ReadCurrent(1)
+        Bench.ShowSettingsNode("Temperature Alarm")
+        Bench.WaitFor(Function() TempAlarmPanel.GetInstance.txtAlarmHTL.Text = "60" And TempAlarmPanel.GetInstance.NumericUpDown1.Value = 10, "the TAS reply")
+        Bench.Ui(Sub()
+                     TempAlarmPanel.GetInstance.txtAlarmHTL.Text = "90"
+                     TempAlarmPanel.GetInstance.txtAlarmLTL.Text = "-5"
+                     TempAlarmPanel.GetInstance.ExececuteMethodButton.PerformClick()
+                 End Sub)
+        Bench.WaitFor(Function() ComPorts.allGiDevices(0).LowTempAlarmLimit = "-5" And ComPorts.TxQueueTailIndex = 0, "the TAH and TAL replies")
+        Bench.Ui(Sub()
+                     TempAlarmPanel.GetInstance.txtAlarmHTL.Text = ""
+                     TempAlarmPanel.GetInstance.ResetValuesButton.PerformClick()
+                 End Sub)
+        Bench.WaitFor(Function() TempAlarmPanel.GetInstance.txtAlarmHTL.Text = "90" And TempAlarmPanel.GetInstance.txtAlarmLTL.Text = "-5", "the device's new limits")
+    End Sub
+
+    <Fact>
+    Public Sub TemperatureLimitsOutOfRangeOrOrderAreRefused()
+        Bench.ReadCurrent(1)
+        Bench.ShowSettingsNode("Temperature Alarm")
+        Dim before As Integer = Bench.Ui(Function() Form.txtMonitor.TextLength)
+        For Each limits As String() In {New String() {"261", "0", "more than 260"}, New String() {"50", "-21", "less than -20.1"}, New String() {"30", "30", "has to be more than"}}
+            Bench.Ui(Sub()
+                         TempAlarmPanel.GetInstance.txtAlarmHTL.Text = limits(0)
+                         TempAlarmPanel.GetInstance.txtAlarmLTL.Text = limits(1)
+                     End Sub)
+            Bench.Post(Sub() TempAlarmPanel.GetInstance.ExececuteMethodButton.PerformClick())
+            Assert.Contains(limits(2), Bench.AnswerBox(DialogResult.OK))
+        Next
+        Bench.WaitFor(Function() ComPorts.TxQueueTailIndex = 0, "the polls")
+        Assert.DoesNotContain(",ta,h,", Bench.Ui(Function() Form.txtMonitor.Text.Substring(before)))
+    End Sub
+
+    ''' <summary>
+    ''' Hands a reply to ProcessRxMessage as the receive path does, after the command it answers.
+    ''' </summary>
+    Private Sub Reply(ByVal command As String, ByVal text As String)
+        Bench.Ui(Sub()
+                     Form.UserPort1.GetTxCommandInfo(command)
+                     Form.UserPort1.ProcessRxMessage("!01," & text)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReplyParsersStoreWholeRepliesOnly()
+        Bench.Connect()
+        Bench.Ui(Sub() Form.CurDevInd = 0)
+        Reply("df", "DF:M")
+        Assert.Equal("M", ComPorts.allGiDevices(0).DeviceFunction)
+        Reply("df", "DF:")
+        Reply("df,C", "FD:C")
+        Reply("df,C", "DFC")
+        Assert.Equal("M", ComPorts.allGiDevices(0).DeviceFunction)
+        Reply("df,C", "DF:C")
+        Assert.Equal("C", ComPorts.allGiDevices(0).DeviceFunction)
+
+        Reply("sc,l,E", "SCL:E")
+        Assert.Equal("E", ComPorts.allGiDevices(0).PWM_FlowLinearizer)
+
+        Reply("p", "PO:E,10,0.5")
+        Assert.Null(ComPorts.allGiDevices(0).POMode)
+        Reply("p", "PO:E,10,0.5,100")
+        Assert.Equal({"E", "10", "0.5", "100"}, {ComPorts.allGiDevices(0).POMode, ComPorts.allGiDevices(0).POStartFlow, ComPorts.allGiDevices(0).POUnitPerPulse, ComPorts.allGiDevices(0).POActiveTime})
+
+        Reply("og", "OG:D,1.0,1.0,0,0,0,28.96,extra")
+        Assert.Equal("28.96,extra", ComPorts.allGiDevices(0).OG_MW)
+    End Sub
+End Class
