@@ -101,7 +101,7 @@ Partial Public Class MainForm
                 ToolStripStatusLabel2.Text = textToAdd
                 ToolStripStatusLabel2.ForeColor = textColor
             Case "DisplayCurrentSettings"
-                ToolStripStatusLabel1.Text = UserPort1.SelectedPort.PortName & " " & UserPort1.SelectedPort.BaudRate & IIf(RS232, " RS-232", " RS-485").ToString
+                ToolStripStatusLabel1.Text = UserPort1.SelectedPort.PortName & " " & UserPort1.SelectedPort.BaudRate & If(RS232, " RS-232", " RS-485")
             Case "AppendToReceiveCommandBufer"
                 RxBuffer &= textToAdd
                 ProcessRxBuffer()

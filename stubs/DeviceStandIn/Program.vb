@@ -1,3 +1,4 @@
+' Stand-in for the devices on the serial bus of TalvoNex (see the summary below).
 Imports System.IO
 Imports System.Text
 

@@ -182,6 +182,19 @@ Public Class Bench
     End Sub
 End Class
 
+''' <summary>
+''' The tests of the program: they share the one running program and its stand-in.
+''' </summary>
+Public MustInherit Class ProgramTests
+    Protected ReadOnly Bench As Bench
+    Protected ReadOnly Form As MainForm
+
+    Protected Sub New(ByVal bench As Bench)
+        Me.Bench = bench
+        Form = bench.Form
+    End Sub
+End Class
+
 <CollectionDefinition("Program")>
 Public Class ProgramCollection
     Implements ICollectionFixture(Of Bench)

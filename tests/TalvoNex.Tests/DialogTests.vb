@@ -4,12 +4,10 @@
 ''' </summary>
 <Collection("Program")>
 Public Class DialogTests
-    Private ReadOnly Bench As Bench
-    Private ReadOnly Form As MainForm
+    Inherits ProgramTests
 
     Public Sub New(ByVal bench As Bench)
-        Me.Bench = bench
-        Form = bench.Form
+        MyBase.New(bench)
     End Sub
 
     Private Function Dialog(Of T As Form)() As T

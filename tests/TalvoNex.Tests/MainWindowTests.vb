@@ -5,12 +5,10 @@ Imports System.IO
 ''' </summary>
 <Collection("Program")>
 Public Class MainWindowTests
-    Private ReadOnly Bench As Bench
-    Private ReadOnly Form As MainForm
+    Inherits ProgramTests
 
     Public Sub New(ByVal bench As Bench)
-        Me.Bench = bench
-        Form = bench.Form
+        MyBase.New(bench)
     End Sub
 
     <Fact>
@@ -48,6 +46,24 @@ Public Class MainWindowTests
         Assert.Equal("FS: 100.0 L/min", Bench.Ui(Function() Form.ToolStripStatusLabel12.Text))
         Bench.WaitFor(Function() Form.FlowRate(0).Text.EndsWith(" litr/min") And Form.TagName(0).Text = "FIC-02", "the polled row")
         Assert.Equal("Controller PI Data", Bench.Ui(Function() Form.GroupBox1.Text))
+    End Sub
+
+    <Fact>
+    Public Sub RepliesAreSplitAtCarriageReturn()
+        Bench.Connect()
+        Dim stored As New List(Of String)
+        Bench.Ui(Sub()
+                     Form.CurDevInd = 0
+                     Form.UserPort1.GetTxCommandInfo("s")
+                     Form.AccessForm("AppendToReceiveCommandBufer", "!01,S:1", Color.Black)
+                     stored.Add(ComPorts.allGiDevices(0).SavedSetPoint)
+                     Form.AccessForm("AppendToReceiveCommandBufer", "2.5" & vbCr & "!01,S:", Color.Black)
+                     stored.Add(ComPorts.allGiDevices(0).SavedSetPoint)
+                     Form.AccessForm("AppendToReceiveCommandBufer", "7" & vbCr, Color.Black)
+                     stored.Add(ComPorts.allGiDevices(0).SavedSetPoint)
+                 End Sub)
+        Assert.NotEqual("1", stored(0))
+        Assert.Equal({"12.5", "7"}, stored.Skip(1).ToArray())
     End Sub
 
     <Fact>

@@ -3,12 +3,10 @@
 ''' </summary>
 <Collection("Program")>
 Public Class SettingsTests
-    Private ReadOnly Bench As Bench
-    Private ReadOnly Form As MainForm
+    Inherits ProgramTests
 
     Public Sub New(ByVal bench As Bench)
-        Me.Bench = bench
-        Form = bench.Form
+        MyBase.New(bench)
     End Sub
 
     <Fact>
