@@ -194,7 +194,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Synchronizes the device chosen in the device number box, then polls it on tmrPIRead.
     ''' </summary>
-    Friend Sub ReadCurrentToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReadCurrentToolStripMenuItem.Click
+    Private Sub ReadCurrentToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReadCurrentToolStripMenuItem.Click
         StopReading()
         CurDevInd = CInt(cmbDevNum.Text) - 1
         strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS845Address
@@ -220,11 +220,7 @@ Partial Public Class MainForm
         If ComPorts.TxQueueTailIndex = 0 Then ComPorts.SendComandToTxQueue("pi")
         myDeviceName(CurDevInd) = ComPorts.allGiDevices(CurDevInd).UserTagName
         TagName(0).Text = myDeviceName(CurDevInd)
-        FlowRate(0).Text = ComPorts.allPiDevices(CurDevInd).VolFlow & " " & ComPorts.allGiDevices(CurDevInd).VolFlowUnits
-        Totalizer(0).Text = ComPorts.allPiDevices(CurDevInd).Total1Reading & " " & GetTotalUnitsAllPI(CurDevInd)
-        Totalizer2(0).Text = ComPorts.allPiDevices(CurDevInd).Total2Reading & " " & GetTotalUnitsAllPI(CurDevInd)
-        FlowAlarm(0).Text = alarm
-        DiagEvents(0).Text = ComPorts.allPiDevices(CurDevInd).DiagnosticEventReg
+        RefreshRow(0, CurDevInd)
         ' A change of the flow alarm reading is shown in the status bar until the next change.
         If alarm <> FAlarmStatusHold Then
             FAlarmStatusHold = alarm
@@ -352,16 +348,23 @@ Partial Public Class MainForm
         Dim rows(TotalPIDev - 1) As String
         For row As Integer = 0 To TotalPIDev - 1
             Dim devIndex As Integer = AllPIDevIndexes(row)
-            FlowRate(row).Text = ComPorts.allPiDevices(devIndex).VolFlow & " " & ComPorts.allGiDevices(devIndex).VolFlowUnits
-            Totalizer(row).Text = ComPorts.allPiDevices(devIndex).Total1Reading & " " & GetTotalUnitsAllPI(devIndex)
-            Totalizer2(row).Text = ComPorts.allPiDevices(devIndex).Total2Reading & " " & GetTotalUnitsAllPI(devIndex)
-            FlowAlarm(row).Text = ComPorts.allPiDevices(devIndex).FlowAlarmReading
-            DiagEvents(row).Text = ComPorts.allPiDevices(devIndex).DiagnosticEventReg
+            RefreshRow(row, devIndex)
             If Not SetPoint(row).Focused Then SetPoint(row).Text = ComPorts.allPiDevices(devIndex).SetPoint
             rows(row) = String.Join(vbTab, New String() {DeviceNum(row).Text, TagName(row).Text, SetPoint(row).Text, FlowRate(row).Text, Totalizer(row).Text, Totalizer2(row).Text, FlowAlarm(row).Text, DiagEvents(row).Text})
         Next
         Return rows
     End Function
+
+    ''' <summary>
+    ''' Shows a device's latest process info in a row of the table.
+    ''' </summary>
+    Private Sub RefreshRow(ByVal row As Integer, ByVal devIndex As Integer)
+        FlowRate(row).Text = ComPorts.allPiDevices(devIndex).VolFlow & " " & ComPorts.allGiDevices(devIndex).VolFlowUnits
+        Totalizer(row).Text = ComPorts.allPiDevices(devIndex).Total1Reading & " " & GetTotalUnitsAllPI(devIndex)
+        Totalizer2(row).Text = ComPorts.allPiDevices(devIndex).Total2Reading & " " & GetTotalUnitsAllPI(devIndex)
+        FlowAlarm(row).Text = ComPorts.allPiDevices(devIndex).FlowAlarmReading
+        DiagEvents(row).Text = ComPorts.allPiDevices(devIndex).DiagnosticEventReg
+    End Sub
 
     ''' <summary>
     ''' Switches the log of the all-devices table on and off; while it is on, each full round of
