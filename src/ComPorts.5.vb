@@ -54,12 +54,12 @@ Partial Public Class ComPorts
                             If FirstArgSt > 0 Then
                                 RealArg = Microsoft.VisualBasic.Left(FirstArgSubstring, FirstArgSt - 1)
                                 If NotVisible = False Then
-                                    ' Any mode other than "E" clears the radio button, so an
+                                    ' Any mode other than "E" checks Disabled, so an
                                     ' unexpected value shows as the other mode.
                                     If RealArg = "E" Then
                                         TempAlarmPanel.GetInstance().RadioButton1.Checked = True
                                     Else
-                                        TempAlarmPanel.GetInstance().RadioButton1.Checked = False
+                                        TempAlarmPanel.GetInstance().RadioButton2.Checked = True
                                     End If
                                 End If
                                 FirstArgSubstring = Microsoft.VisualBasic.Mid(FirstArgSubstring, FirstArgSt + 1)

@@ -93,8 +93,9 @@ Public Class TempAlarmPanel : Inherits TaskPanelBase
 
         IsInLimits = CheckLimits(txtAlarmHTL.Text, txtAlarmLTL.Text)
         If IsInLimits = True Then
-            ' Only values that differ from the stored device value are queued. Comparing through
-            ' Val treats "25" and "25.0" as unchanged.
+            ' Only values that differ from the stored device value are queued; the mode, which the
+            ' device record does not keep, is sent each time. Comparing through Val treats "25" and
+            ' "25.0" as unchanged.
             If Val(txtAlarmHTL.Text) <> Val(allGiDevices(MainForm.CurDevInd).HighTempAlarmLimit) Then
                 ChangedHighVal = txtAlarmHTL.Text
                 Call SendComandToTxQueue("ta,h," & ChangedHighVal)
@@ -110,6 +111,7 @@ Public Class TempAlarmPanel : Inherits TaskPanelBase
             Else
                 ChangedStatus = "D"
             End If
+            Call SendComandToTxQueue("ta," & ChangedStatus)
 
             ' The designer limits the delay to 0 through 3600 seconds.
             If NumericUpDown1.Value <> Val(allGiDevices(MainForm.CurDevInd).TempAlarmDelay) Then

@@ -65,21 +65,24 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub TemperatureAlarmReadsAndWritesItsLimits()
+    Public Sub TemperatureAlarmReadsAndWritesItsLimitsAndMode()
         Bench.ReadCurrent(1)
         Bench.ShowSettingsNode("Temperature Alarm")
         Bench.WaitFor(Function() TempAlarmPanel.GetInstance.txtAlarmHTL.Text = "60" And TempAlarmPanel.GetInstance.NumericUpDown1.Value = 10, "the TAS reply")
         Bench.Ui(Sub()
                      TempAlarmPanel.GetInstance.txtAlarmHTL.Text = "90"
                      TempAlarmPanel.GetInstance.txtAlarmLTL.Text = "-5"
+                     TempAlarmPanel.GetInstance.RadioButton2.Checked = True
                      TempAlarmPanel.GetInstance.ExececuteMethodButton.PerformClick()
                  End Sub)
         Bench.WaitFor(Function() ComPorts.allGiDevices(0).LowTempAlarmLimit = "-5" And ComPorts.TxQueueTailIndex = 0, "the TAH and TAL replies")
         Bench.Ui(Sub()
                      TempAlarmPanel.GetInstance.txtAlarmHTL.Text = ""
+                     TempAlarmPanel.GetInstance.RadioButton1.Checked = True
                      TempAlarmPanel.GetInstance.ResetValuesButton.PerformClick()
                  End Sub)
         Bench.WaitFor(Function() TempAlarmPanel.GetInstance.txtAlarmHTL.Text = "90" And TempAlarmPanel.GetInstance.txtAlarmLTL.Text = "-5", "the device's new limits")
+        Assert.True(Bench.Ui(Function() TempAlarmPanel.GetInstance.RadioButton2.Checked And Not TempAlarmPanel.GetInstance.RadioButton1.Checked), "the device's mode shows Disabled")
     End Sub
 
     <Fact>
