@@ -66,7 +66,9 @@ Public Class AnalogOutCalDialog
         ComPorts.SendComandToTxQueue("write,4,Y") 'start analog input conditioning test
         ChannelNumber = 1
         Dim Msg As String
-        If AnalogInterfaceIn = "V" Then
+        ' The input type comes from the device record, since AnalogInterfaceIn is set only on the
+        ' first tick of a run after load or Cancel.
+        If ComPorts.allGiDevices(MainForm.CurDevInd).AInputType = "V" Then
             Msg = "Apply 5.0 Vdc to the TIO input terminals!" & vbCrLf & "Click [OK] when done."
         Else
             Msg = "Apply 20 mA to the TIO input terminals!" & vbCrLf & "Click [OK] when done."
@@ -85,8 +87,8 @@ Public Class AnalogOutCalDialog
             ProgressBar1.Value = 1
             ProgressBar1.Step = 1
             ACProgBarCounter = 1
-            ' Timer3 ticks every 500 ms. Its first tick after load or Cancel only sets up the
-            ' interface types.
+            ' Timer3 ticks every 500 ms. Its first tick after load or Cancel sets up the interface
+            ' types before the readings start.
             Timer3.Enabled = True
             Timer3.Start()
         Else
@@ -265,15 +267,16 @@ Public Class AnalogOutCalDialog
                 End If
             Else
                 ' 3600 is the gap between the two commanded values, 4000 and 400. Example:
-                ' readings of 16.2 and 1.8 mA give 3600 / 14.4 = 250 and an offset of (1.62 - 1.8)
-                ' * 250 = -45.
+                ' readings of 16.2 and 1.8 mA give 3600 / 14.4 = 250 and an offset of 400 - 1.8 *
+                ' 250 = -50.
                 Out1_Scale_mA = 3600 / (AOspan1Reading - AOoffset1Reading)
-                Out1_Offset_mA = (AOspan1Reading / 10.0 - AOoffset1Reading) * Out1_Scale_mA
+                Out1_Offset_mA = 400.0 - AOoffset1Reading * Out1_Scale_mA
             End If
-            Dim Offset1Str As String = Format(Out1_Offset_mA, "#0.######")
+            Dim Offset1Str As String = Out1_Offset_mA.ToString("#0.######", Globalization.CultureInfo.InvariantCulture)
             ' Only the offset is cut to six decimals. The scale is sent with ToString's full
-            ' precision in the current culture's number format.
-            lblSpanV2.Text = Out1_Scale_mA.ToString
+            ' precision. Both take a decimal point whatever the culture, since a comma separates
+            ' the command's fields.
+            lblSpanV2.Text = Out1_Scale_mA.ToString(Globalization.CultureInfo.InvariantCulture)
             lblOffsetV2.Text = Offset1Str
 
             Dim Msg2 As String
@@ -453,9 +456,9 @@ Public Class AnalogOutCalDialog
             If keyascii = 13 Then
                 If Val(TextBox1.Text) >= -50.0 And Val(TextBox1.Text) < 50.0 Then 'set offset
                     If AnalogInterfaceIn = "V" Then
-                        ComPorts.SendComandToTxQueue("mw,58," & Me.TextBox1.Text)
+                        ComPorts.SendComandToTxQueue("mw,58," & Val(TextBox1.Text).ToString("#0.######", Globalization.CultureInfo.InvariantCulture))
                     Else
-                        ComPorts.SendComandToTxQueue("mw,54," & Me.TextBox1.Text)
+                        ComPorts.SendComandToTxQueue("mw,54," & Val(TextBox1.Text).ToString("#0.######", Globalization.CultureInfo.InvariantCulture))
                     End If
                 End If
             Else
@@ -469,12 +472,12 @@ Public Class AnalogOutCalDialog
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         ' Same range as the Enter path in TextBox1_KeyPress. Text outside it is ignored without a
-        ' message.
+        ' message. The value checked, not the raw text, is what is sent.
         If (Val(TextBox1.Text) >= -50.0 And Val(TextBox1.Text) < 50.0) Then 'set offset
             If AnalogInterfaceIn = "V" Then
-                ComPorts.SendComandToTxQueue("mw,58," & Me.TextBox1.Text)
+                ComPorts.SendComandToTxQueue("mw,58," & Val(TextBox1.Text).ToString("#0.######", Globalization.CultureInfo.InvariantCulture))
             Else
-                ComPorts.SendComandToTxQueue("mw,54," & Me.TextBox1.Text)
+                ComPorts.SendComandToTxQueue("mw,54," & Val(TextBox1.Text).ToString("#0.######", Globalization.CultureInfo.InvariantCulture))
             End If
         End If
     End Sub
@@ -482,11 +485,12 @@ Public Class AnalogOutCalDialog
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         If (Val(TextBox2.Text) >= -50.0 And Val(TextBox2.Text) < 50.0) Then
             Dim offset2 As Double
+            offset2 = Val(TextBox2.Text)
+            lblOffsetV2.Text = offset2.ToString("#0.######", Globalization.CultureInfo.InvariantCulture)
             If AnalogInterfaceOut = "V" Then  ' output 5 Vdc
+                ComPorts.SendComandToTxQueue("mw,56," & lblOffsetV2.Text)
             Else
-                offset2 = Val(TextBox2.Text)
-                lblOffsetV2.Text = Format(offset2, "#0.######")
-                ComPorts.SendComandToTxQueue("mw,50," & Format(offset2, "#0.######"))
+                ComPorts.SendComandToTxQueue("mw,50," & lblOffsetV2.Text)
             End If
         End If
     End Sub
@@ -501,11 +505,11 @@ Public Class AnalogOutCalDialog
             If keyascii = 13 Then
                 If (Val(TextBox2.Text) >= -50.0 And Val(TextBox2.Text) < 50.0) Then
                     offset2 = Val(TextBox2.Text)
-                    lblOffsetV2.Text = Format(offset2, "#0.######")
+                    lblOffsetV2.Text = offset2.ToString("#0.######", Globalization.CultureInfo.InvariantCulture)
                     If AnalogInterfaceOut = "V" Then
-                        ComPorts.SendComandToTxQueue("mw,56," & Format(offset2, "#0.######"))
+                        ComPorts.SendComandToTxQueue("mw,56," & lblOffsetV2.Text)
                     Else
-                        ComPorts.SendComandToTxQueue("mw,50," & Format(offset2, "#0.######"))
+                        ComPorts.SendComandToTxQueue("mw,50," & lblOffsetV2.Text)
                     End If
                 End If
             Else
@@ -559,6 +563,7 @@ Public Class AnalogOutCalDialog
 
             End If
             ProgCurrentInd = 1
+            Timer3.Start()
         ElseIf ProgCurrentInd = 1 Then
             ' Each tick requests one reading. A phase runs nine ticks, because the counter starts
             ' at 1 and the phase ends when it reaches 10, which is about 4.5 s at the 500 ms
@@ -662,10 +667,10 @@ Public Class AnalogOutCalDialog
                 ' map to 0 and 4000 counts map to 1.
                 aspan = 1.0 / (Val(lblSpanC1.Text) - Val(lblOffsetC1.Text))
                 aoffset = -aspan * Val(lblOffsetC1.Text)
-                ' Six decimals keep only three significant digits of a span near 1/3200. The
-                ' device receives these rounded label texts, not aspan itself.
-                lblSpanV1.Text = Format(aspan, "#0.######")
-                lblOffsetV1.Text = Format(aoffset, "#0.######")
+                ' Twelve decimals keep the span near 1/3200 whole, and the decimal point holds in
+                ' any culture. The device receives these label texts.
+                lblSpanV1.Text = aspan.ToString("#0.############", Globalization.CultureInfo.InvariantCulture)
+                lblOffsetV1.Text = aoffset.ToString("#0.######", Globalization.CultureInfo.InvariantCulture)
                 Dim Msg2 As String
                 If AnalogInterfaceIn = "V" Then
                     Msg2 = "0-5 Vdc Input calibration has been completed!" & vbCrLf & "Click [OK] to save calibration parameters."

@@ -43,6 +43,7 @@ Partial Public Class ComPorts
                                 If Not m_raw_design Then
                                     If Stime = "E" Then
                                         FlowAlarmPanel.GetInstance.RadioButton1.Checked = True
+                                        FlowAlarmPanel.GetInstance.lblAlarmStatus.Text = allPiDevices(MainForm.CurDevInd).FlowAlarmReading
                                         FlowAlarmPanel.GetInstance.lblAlarmStatus.Enabled = True
                                     Else
                                         FlowAlarmPanel.GetInstance.RadioButton1.Checked = False
@@ -94,18 +95,11 @@ Partial Public Class ComPorts
                                                 ' Rest is "1".
                                                 If Len(Rest) > 0 Then
                                                     Stime = Rest
-                                                    ' The latch flag is written only inside this panel
-                                                    ' guard, so with no panel open the stored latch
-                                                    ' keeps its previous value.
-                                                    If Not m_raw_design Then
-                                                        If Val(Stime) = 1 Then
-                                                            allGiDevices(MainForm.CurDevInd).FlowAlarmLatch = True
-                                                            FlowAlarmPanel.GetInstance.CheckBox3.Checked = True
-                                                        Else
-                                                            allGiDevices(MainForm.CurDevInd).FlowAlarmLatch = False
-                                                            FlowAlarmPanel.GetInstance.CheckBox3.Checked = False
-                                                        End If
-                                                    End If
+                                                    ' The latch flag is stored whether or not the
+                                                    ' panel is open.
+                                                    allGiDevices(MainForm.CurDevInd).FlowAlarmLatch = (Val(Stime) = 1)
+                                                    If Not m_raw_design Then FlowAlarmPanel.GetInstance.CheckBox3.Checked = allGiDevices(MainForm.CurDevInd).FlowAlarmLatch
+                                                    Ind = Ind + 1
                                                 Else
                                                     Console.WriteLine("Argument#6 is missing")
                                                     Return ReturnValue
@@ -184,11 +178,11 @@ Partial Public Class ComPorts
                         If Stime = "AA" Then
                             Rest = Mid(Reply, CommaInd + 1)
                             If Len(Rest) > 0 Then
-                                ' The value is stored in FlowAlarmDelay whenever it is not
+                                ' The value is stored in FlowAlarmAudible whenever it is not
                                 ' negative. Non-numeric text gives Val 0 and is stored as is,
                                 ' while a negative value is ignored without a log message.
                                 If Val(Rest) >= 0 Then
-                                    allGiDevices(MainForm.CurDevInd).FlowAlarmDelay = Rest
+                                    allGiDevices(MainForm.CurDevInd).FlowAlarmAudible = Rest
                                 End If
                             Else
                                 Console.WriteLine("Argument#1 is missing")
@@ -222,6 +216,7 @@ Partial Public Class ComPorts
                                         FlowAlarmPanel.GetInstance.lblAlarmStatus.Enabled = False
 
                                     Else
+                                        FlowAlarmPanel.GetInstance.lblAlarmStatus.Text = allPiDevices(MainForm.CurDevInd).FlowAlarmReading
                                         FlowAlarmPanel.GetInstance.lblAlarmStatus.Enabled = True
                                         FlowAlarmPanel.GetInstance.lblAlarmStatus.BackColor = Color.WhiteSmoke
                                     End If
@@ -300,6 +295,7 @@ Partial Public Class ComPorts
                                 If Len(Stime) > 0 Then
 
                                     allGiDevices(MainForm.CurDevInd).LowFlowAlarmLimit = Val(Stime)
+                                    Ind = Ind + 1
                                 Else
                                     Console.WriteLine("Argument#2 is missing")
                                     Return ReturnValue
@@ -318,6 +314,8 @@ Partial Public Class ComPorts
                         Console.WriteLine("Delimiter ':' is missing")
                         Return ReturnValue
                     End If
+                    If Ind = ExpectedNum Then ReturnValue = True
+                Else
                     Console.WriteLine("Wrong number of arguments")
                     Return ReturnValue
                 End If
@@ -370,8 +368,8 @@ Partial Public Class ComPorts
 
         End Select
 
-        ' Only the "s" branch can set ReturnValue, so every other command returns False here even
-        ' after its values were stored.
+        ' Only the "s" and "c" branches can set ReturnValue, so every other command returns False
+        ' here even after its values were stored.
         Return ReturnValue
     End Function
 

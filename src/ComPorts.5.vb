@@ -106,15 +106,9 @@ Partial Public Class ComPorts
                                                     ' comma. Val reads only the leading number, so "1"
                                                     ' latches while "0", "1.5" or text do not.
                                                     RealArg = FirstArgSubstring
-                                                    If NotVisible = False Then
-                                                        If Val(RealArg) = 1 Then
-                                                            allGiDevices(MainForm.CurDevInd).TempAlarmLatch = True
-                                                            TempAlarmPanel.GetInstance().CheckBox3.Checked = True
-                                                        Else
-                                                            allGiDevices(MainForm.CurDevInd).TempAlarmLatch = False
-                                                            TempAlarmPanel.GetInstance().CheckBox3.Checked = False
-                                                        End If
-                                                    End If
+                                                    allGiDevices(MainForm.CurDevInd).TempAlarmLatch = (Val(RealArg) = 1)
+                                                    If NotVisible = False Then TempAlarmPanel.GetInstance().CheckBox3.Checked = allGiDevices(MainForm.CurDevInd).TempAlarmLatch
+                                                    FirstArgCount = FirstArgCount + 1
                                                 Else
                                                     Console.WriteLine("Argument#6 is missing")
                                                     Return ExecuteSucceed
@@ -418,15 +412,9 @@ Partial Public Class ComPorts
                                                     ' comma. Val reads only the leading number, so "1"
                                                     ' latches while "0", "1.5" or text do not.
                                                     RealArg = FirstArgSubstring
-                                                    If NotVisible = False Then
-                                                        If Val(RealArg) = 1 Then
-                                                            allGiDevices(MainForm.CurDevInd).PresAlarmLatch = True
-                                                            PresAlarmPanel.GetInstance().CheckBox3.Checked = True
-                                                        Else
-                                                            allGiDevices(MainForm.CurDevInd).PresAlarmLatch = False
-                                                            PresAlarmPanel.GetInstance().CheckBox3.Checked = False
-                                                        End If
-                                                    End If
+                                                    allGiDevices(MainForm.CurDevInd).PresAlarmLatch = (Val(RealArg) = 1)
+                                                    If NotVisible = False Then PresAlarmPanel.GetInstance().CheckBox3.Checked = allGiDevices(MainForm.CurDevInd).PresAlarmLatch
+                                                    FirstArgCount = FirstArgCount + 1
                                                 Else
                                                     Console.WriteLine("Argument#6 is missing")
                                                     Return ExecuteSucceed

@@ -163,6 +163,7 @@ Partial Public Class ComPorts
                                                     End If
                                                 End If
                                                 MixedData = Mid(MixedData, PosDelim + 1)
+                                                TotalIndex = TotalIndex + 1
                                                 PosDelim = InStr(MixedData, Delim)
                                                 If PosDelim > 0 Then
                                                     trimmed = Left(MixedData, PosDelim - 1)  'Volume limit
@@ -479,6 +480,7 @@ Partial Public Class ComPorts
                                             Else
                                                 allGiDevices(MainForm.CurDevInd).Total2VolLimit = Val(trimmed)
                                             End If
+                                            TotalIndex = TotalIndex + 1
                                         Else
                                             Console.WriteLine("Data Field #2 is missing")
                                             Return False
@@ -667,12 +669,14 @@ Partial Public Class ComPorts
                                 If trimmed = "T1M" Or trimmed = "T2M" Then
                                     MixedData = Mid(Reply, PosDelim + 1)    'Get rid of the heading, Only mode data left
                                     If Len(MixedData) > 0 Then
-                                        ' Only totalizer 2's record receives a count direction
-                                        ' here. A "T1M" reply passes the header check, but nothing
-                                        ' is stored.
-                                        If TotalizerNum = 2 Then
+                                        ' The count direction goes to the record of the
+                                        ' totalizer the command named.
+                                        If TotalizerNum = 1 Then
+                                            allGiDevices(MainForm.CurDevInd).Total1CountDirection = MixedData
+                                        Else
                                             allGiDevices(MainForm.CurDevInd).Total2CountDirection = MixedData
                                         End If
+                                        TotalIndex = TotalIndex + 1
                                     Else
                                         Console.WriteLine("Data Field #1 is missing")
                                         Return False

@@ -492,10 +492,12 @@ Partial Public Class ComPorts
 
 
                     If Len(Data) > 0 Then
-                        ' The "&H" prefix makes CInt read the data as hex, so "1F" gives 31. Text
-                        ' that is not hex makes CInt throw instead of returning False.
-                        Data = "&H" + Data   'Parse data as hexadecimal
-                        Bitmask = CInt(Data)
+                        ' The data is read as hex, so "1F" gives 31. Text that is not hex, or
+                        ' longer than 32 bits, returns False.
+                        If Not Integer.TryParse(Data, Globalization.NumberStyles.HexNumber, Nothing, Bitmask) Then   'Parse data as hexadecimal
+                            Console.WriteLine("Data Field #1 is not hex")
+                            Return SuccessfullyParsed
+                        End If
 
                         ' Only bits 0 to 13 are shown, so Ulabels needs at least 14 entries and
                         ' higher bits are ignored. For example, "5" sets bits 0 and 2, giving a
@@ -558,8 +560,10 @@ Partial Public Class ComPorts
 
 
                         If Len(Data) > 0 Then
-                            Data = "&H" + Data   'Parse data as hexadecimal
-                            Bitmask = CInt(Data)
+                            If Not Integer.TryParse(Data, Globalization.NumberStyles.HexNumber, Nothing, Bitmask) Then   'Parse data as hexadecimal
+                                Console.WriteLine("Data Field #1 is not hex")
+                                Return SuccessfullyParsed
+                            End If
 
                             For a = 0 To &HD
 
@@ -654,10 +658,12 @@ Partial Public Class ComPorts
 
 
                 If Len(Data) > 0 Then
-                    Data = "&H" + Data   'Parse data as hexadecimal
-                    ' The conversion runs before the NumOfArg test, so malformed hex throws even
-                    ' when the checkboxes would not be updated.
-                    Bitmask = CInt(Data)
+                    ' The conversion runs before the NumOfArg test, so malformed hex returns False
+                    ' even when the checkboxes would not be updated.
+                    If Not Integer.TryParse(Data, Globalization.NumberStyles.HexNumber, Nothing, Bitmask) Then   'Parse data as hexadecimal
+                        Console.WriteLine("Data Field #1 is not hex")
+                        Return SuccessfullyParsed
+                    End If
 
                     ' The checkboxes are written only when the command had no arguments. The field
                     ' is counted either way, so a well-formed reply still returns True.
@@ -754,10 +760,12 @@ Partial Public Class ComPorts
 
 
                 If Len(Data) > 0 Then
-                    Data = "&H" + Data   'Parse data as hexadecimal
                     ' Here too the hex conversion comes before the argument check, so malformed
-                    ' data throws regardless of NumOfArg.
-                    Bitmask = CInt(Data)
+                    ' data returns False regardless of NumOfArg.
+                    If Not Integer.TryParse(Data, Globalization.NumberStyles.HexNumber, Nothing, Bitmask) Then   'Parse data as hexadecimal
+                        Console.WriteLine("Data Field #1 is not hex")
+                        Return SuccessfullyParsed
+                    End If
                     ' SEM_Panel checkboxes change only for a command with no arguments, while
                     ' success still depends only on the reply format.
                     If myCommandInfo.NumOfArg = 0 Then

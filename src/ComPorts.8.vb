@@ -26,8 +26,8 @@ Partial Public Class ComPorts
 
         W_Panel_Avail = False
         S_Panel_Avail = False
-        ' Each flag is True when no panel instance exists. The "Not W_Panel_Avail" guards below
-        ' therefore run the panel writes only while a panel is open.
+        ' Each flag is True when no panel instance exists. The "Not W_Panel_Avail" and "Not
+        ' S_Panel_Avail" guards below therefore run the panel writes only while a panel is open.
         W_Panel_Avail = (SEL_Panel.panelInstance Is Nothing)
         S_Panel_Avail = (SEM_Panel.panelInstance Is Nothing)
 
@@ -89,6 +89,7 @@ Partial Public Class ComPorts
                     GoTo exit_SL_Msges
                 End If
             Case "m"
+                ExpectedNumOfMsgParts = 1
                 If Me.myCommandInfo.NumOfArg = 1 Then
                     delimpos = InStr(Reply, delimit)
                     If delimpos > 0 Then        'deliminating symbol exists in Reply
@@ -102,7 +103,7 @@ Partial Public Class ComPorts
                                 Temp_Str = "&H" & payload
                                 intMask = CInt(Temp_Str)
 
-                                If Not W_Panel_Avail Then
+                                If Not S_Panel_Avail Then
                                     Dim m As Byte
                                     ' Only bits 0 to 15 are shown. Higher mask bits are ignored.
                                     For m = 0 To 15
@@ -167,8 +168,8 @@ Partial Public Class ComPorts
 
             Case "r"
                 ' The log entry index comes from the second command argument.
+                ExpectedNumOfMsgParts = 3
                 If Me.myCommandInfo.NumOfArg = 2 Then
-                    ExpectedNumOfMsgParts = 3
                     Dim EIndex As Integer
                     ' Val reads only the leading number, so a non-numeric argument gives 0. The
                     ' result must lie within allELRecords.

@@ -42,6 +42,7 @@ Partial Public Class ComPorts
         Public HighFlowAlarmLimit As Double
         Public LowFlowAlarmLimit As Double
         Public FlowAlarmDelay As String
+        Public FlowAlarmAudible As String
         Public FlowAlarmLatch As Boolean
         'RS845
         Public RS845Address As String
@@ -61,6 +62,7 @@ Partial Public Class ComPorts
         'TON command class
         Public Total1Mode As String
         Public Total1PV As String
+        Public Total1CountDirection As String
         Public StartTotal1atFlow As Double
         Public Total1VolLimit As Double
         Public Total1PODelay As String
@@ -535,6 +537,7 @@ Partial Public Class ComPorts
                                     Next dataInt
                                 End If
                             End If
+                            revNum += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
                             Return messageOk
@@ -552,6 +555,7 @@ Partial Public Class ComPorts
         If revNum = ArgNumExpect Then
             messageOk = True
         End If
+        Return messageOk
     End Function
 
     ''' <summary>
@@ -683,5 +687,6 @@ Partial Public Class ComPorts
         If revNum = ArgNumExpect Then
             messageOk = True
         End If
+        Return messageOk
     End Function
 End Class

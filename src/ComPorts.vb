@@ -297,6 +297,8 @@ Partial Public Class ComPorts
                         ' handled in WriteToComPort.
                         SelectedPort.ReadTimeout = 5000
                         SelectedPort.WriteTimeout = 5000
+                        RemoveHandler SelectedPort.DataReceived, SerialDataReceivedEventHandler1
+                        RemoveHandler SelectedPort.ErrorReceived, SerialErrorReceivedEventHandler1
                         AddHandler SelectedPort.DataReceived, SerialDataReceivedEventHandler1
                         AddHandler SelectedPort.ErrorReceived, SerialErrorReceivedEventHandler1
                         RaiseEvent UserInterfaceData("DisplayCurrentSettings", "", Color.Black)
@@ -347,9 +349,9 @@ Partial Public Class ComPorts
                 iEOC = InStr(TxCommand, Chr(&HD), CompareMethod.Binary)
                 If (iEOC <> 0) Then
                     iStart = InStr(TxCommand, ch, CompareMethod.Binary)
-                    ' A frame beginning "!00" leaves ReadyToTransmit and the queue head as they
-                    ' are. Any other address, or a frame with no leading "!" as in RS232 mode,
-                    ' stops further sends and removes the head of the queue.
+                    ' A frame beginning "!00" leaves the queue head as it is. Any other address,
+                    ' or a frame with no leading "!" as in RS232 mode, stops further sends and
+                    ' removes the head of the queue.
                     If (iStart = 1) Then
                         sAdr = Mid(TxCommand, iStart + 1, 2)
                         If (sAdr <> "00") Then
@@ -372,6 +374,9 @@ Partial Public Class ComPorts
                 End If
             Loop While iEOC <> 0
             RaiseEvent UserInterfaceData("UpdateStatusLabel", "", Color.Black)
+        Else
+            ' A failed write leaves the head of the queue to be sent again.
+            ReadyToTransmit = True
         End If
     End Sub
     ' **********************************  WriteCompleted() End. ********************************************
@@ -408,14 +413,17 @@ Partial Public Class ComPorts
     Friend Shared Function SendComandToTxQueue(ByVal textToWrite As String) As Boolean
         ' When the queue is full the command is dropped and False is returned. Callers must check
         ' the result if the command has to go out.
-        If (TxQueueTailIndex < MaxTxQueueLen) Then
-            TxQueue(TxQueueTailIndex) = textToWrite
-            TxQueueTailIndex = TxQueueTailIndex + 1
-            SendComandToTxQueue = True
-        Else
-            Console.WriteLine("TxQueue is overloaded: " & CStr(TxQueueTailIndex))
-            SendComandToTxQueue = False
-        End If
+        ' WriteCompleted shifts the queue on a thread-pool thread, so both hold its lock.
+        SyncLock TxQueue
+            If (TxQueueTailIndex < MaxTxQueueLen) Then
+                TxQueue(TxQueueTailIndex) = textToWrite
+                TxQueueTailIndex = TxQueueTailIndex + 1
+                SendComandToTxQueue = True
+            Else
+                Console.WriteLine("TxQueue is overloaded: " & CStr(TxQueueTailIndex))
+                SendComandToTxQueue = False
+            End If
+        End SyncLock
     End Function
 
     ' *********************************************************** Process TxQueue for Broadcast OR Direct mode. Beginning of a Method definition ************************************************
@@ -477,7 +485,8 @@ Partial Public Class ComPorts
         If (TxQueueTailIndex > 0) Then
             If (ReadyToTransmit) Then
                 ' Only the head of the queue is sent. It is removed later in WriteCompleted, and
-                ' ReadyToTransmit keeps a second send from starting first.
+                ' ReadyToTransmit, cleared here, keeps a second send from starting first.
+                ReadyToTransmit = False
                 Call GetTxCommandInfo(TxQueue(0))
                 If (Not MainForm.RS232) Then
                     If (MainForm.RunAllPIupdateActive And MainForm.AllPISPRequest) Then
@@ -525,10 +534,12 @@ Partial Public Class ComPorts
         Dim i As Integer
         ' Shifts entries 1..19 down one place. Slot 19 keeps its old text, but the lowered tail
         ' index keeps it out of use.
-        For i = 0 To (MaxTxQueueLen - 2)
-            TxQueue(i) = TxQueue(i + 1)
-        Next
-        TxQueueTailIndex = TxQueueTailIndex - 1
+        SyncLock TxQueue
+            For i = 0 To (MaxTxQueueLen - 2)
+                TxQueue(i) = TxQueue(i + 1)
+            Next
+            TxQueueTailIndex = TxQueueTailIndex - 1
+        End SyncLock
     End Sub
     ' *********************************************************** Process TxQueue for Broadcast OR Direct mode. End of a Method definition ************************************************
 

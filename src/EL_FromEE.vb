@@ -54,7 +54,7 @@ Public Class EL_FromEE
         TextBox1.Text = ""
         ProgressBar1.Visible = True
         ProgressBar1.Minimum = 1
-        ProgressBar1.Maximum = CInt(NumericUpDown2.Value)
+        ProgressBar1.Maximum = CInt(NumericUpDown2.Value) + 1
         ProgressBar1.Value = 1
         ProgressBar1.Step = 1
         Label3.Visible = True
@@ -85,9 +85,10 @@ Public Class EL_FromEE
         ' The end index itself is still requested, so the range is inclusive.
         If EL_Index <= CInt(NumericUpDown2.Value) Then
             Dim Prog_Var As Integer
-            ' The percentage is the current index over the end index, so a range that starts above
-            ' zero does not begin at 0 %. For example, index 50 with end index 200 shows 25 %.
-            Prog_Var = CInt(CDbl(EL_Index / NumericUpDown2.Value) * 100.0)
+            ' The percentage is the current index over the number of indexes up to the end index,
+            ' so a range that starts above zero does not begin at 0 %. For example, index 50 with
+            ' end index 200 shows 25 %.
+            Prog_Var = CInt(CDbl(EL_Index / (NumericUpDown2.Value + 1)) * 100.0)
             Label3.Text = Prog_Var & " %"
             'here send request for events msg and increment index for EL mem
             ComPorts.SendComandToTxQueue("sl,r," & EL_Index)
@@ -151,7 +152,8 @@ Public Class EL_FromEE
                     ' Code to write the stream goes here.
                     aStreamWriter = New StreamWriter(myStream)
                     Try
-                        For SourceI As Integer = EL_Start_Index To EL_Index
+                        ' EL_Index has gone one past the end index once the load is done.
+                        For SourceI As Integer = EL_Start_Index To EL_Index - 1
                             aStreamWriter.WriteLine(allELRecords(SourceI).EventIndex & vbTab & allELRecords(SourceI).EL_Date & vbTab & allELRecords(SourceI).EL_Time & vbTab & allELRecords(SourceI).EventCode & vbTab & allELRecords(SourceI).EventDescription)
                         Next
                         aStreamWriter.Close()

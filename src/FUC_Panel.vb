@@ -80,7 +80,7 @@ Partial Public Class FUC_Panel
         If Val(TextBox3P.Text) / 100 <> Val(ComPorts.allGiDevices(MainForm.CurDevInd).SavedSetPoint) Then
             ' Accepts 0 up to but not including 150; a rejected value is not sent and not counted.
             If Val(TextBox3P.Text) >= 0 And Val(TextBox3P.Text) < 150 Then
-                US1 = CStr(Val(TextBox3P.Text) / 100)
+                US1 = (Val(TextBox3P.Text) / 100).ToString(Globalization.CultureInfo.InvariantCulture)
                 ComPorts.SendComandToTxQueue("mw,34," + US1)
                 NumberOfParametersToBeWritten = NumberOfParametersToBeWritten + 1
 
@@ -110,8 +110,9 @@ Partial Public Class FUC_Panel
         If NumberOfParametersToBeWritten > 0 Then
             MainForm.ProgressBar1.Visible = True
             MainForm.ProgressBar1.Minimum = 1
-            ' The bar spans only the writes queued here; it is left alone when nothing changed.
-            MainForm.ProgressBar1.Maximum = NumberOfParametersToBeWritten
+            ' The bar spans only the writes queued here, one step each as in the reads; it is left
+            ' alone when nothing changed.
+            MainForm.ProgressBar1.Maximum = NumberOfParametersToBeWritten + 1
             MainForm.ProgressBar1.Value = 1
             MainForm.ProgressBar1.Step = 1
         End If

@@ -19,8 +19,8 @@ Public Class LTCalibration
         Timer1.Stop()
         Timer1.Enabled = False
         EELoadActive = False
-        ' Hiding keeps this instance and its state. Load, and with it the table read, runs only on
-        ' the first Show.
+        ' Hiding keeps this instance. The table is read again, and the timer restarted, each time
+        ' it is shown.
         Me.Hide()
     End Sub
 
@@ -56,10 +56,10 @@ Public Class LTCalibration
                 If ((Val(txtPFS(ActiveTBIndex).Text) >= 0.0) And (Val(txtPFS(ActiveTBIndex).Text) <= 100.0)) Then
                     ' Table points are interleaved in device memory. Each row's %F.S. sits at an
                     ' even address from 118 (row 0) down to 98 (row 10), so row 3 is 112. The
-                    ' device takes fractions, so 50 is sent as 0.5.
+                    ' device takes fractions, so 50 is sent as 0.5, with a point in any culture.
                     memAddr = 118 - ActiveTBIndex * 2
                     If ((memAddr >= 98) And (memAddr <= 118)) Then
-                        SendComandToTxQueue("mw," + memAddr.ToString + "," + Format((Val(txtPFS(ActiveTBIndex).Text) / 100.0), "#0.0#####"))
+                        SendComandToTxQueue("mw," + memAddr.ToString + "," + (Val(txtPFS(ActiveTBIndex).Text) / 100.0).ToString("#0.0#####", Globalization.CultureInfo.InvariantCulture))
                     End If
                 Else
                     MessageBox.Show("PFS Value is out of the range [0-100.0] %F.S.: " + txtPFS(ActiveTBIndex).Text + vbCrLf + "Please correct settings and try again!")
@@ -83,7 +83,7 @@ Public Class LTCalibration
                     ' row 0 down to 99 for row 10, so row 3 is 113. 110 %F.S. is sent as 1.1.
                     memAddr = 119 - ActiveTBIndex * 2
                     If ((memAddr >= 99) And (memAddr <= 119)) Then
-                        SendComandToTxQueue("mw," + memAddr.ToString + "," + Format((Val(txtFreqVal(ActiveTBIndex).Text) / 100.0), "#0.0#####"))
+                        SendComandToTxQueue("mw," + memAddr.ToString + "," + (Val(txtFreqVal(ActiveTBIndex).Text) / 100.0).ToString("#0.0#####", Globalization.CultureInfo.InvariantCulture))
                     End If
                 Else
                     MessageBox.Show("Adjusted PFS Value is out of the range [0-110.0] %F.S.: " + txtFreqVal(ActiveTBIndex).Text + vbCrLf + "Please correct settings and try again!")
@@ -98,9 +98,10 @@ Public Class LTCalibration
 
     End Sub
 
-    Private Sub LTCalibration_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub LTCalibration_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
         Dim iBlank As Integer
         Dim initVolUnits As String
+        If Not Visible Then Exit Sub
         EELoaded = False
         EELoadActive = True
         cmdStartStop.Text = "Stop Update"
@@ -125,7 +126,7 @@ Public Class LTCalibration
             Loop While iBlank
 
             cmbVolUnits.SelectedItem = initVolUnits
-            lblEU.Text = cmbVolUnits.SelectedItem.ToString
+            lblEU.Text = initVolUnits
         Else
             cmbVolUnits.SelectedItem = "%FS "
             lblEU.Text = "%FS "

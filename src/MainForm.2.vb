@@ -29,7 +29,11 @@ Partial Public Class MainForm
         GroupBox1.Visible = True
         ' Layout is held until ResumeLayout at the end, so the whole table is laid out once.
         TableLayoutPanel1.SuspendLayout()
-        TableLayoutPanel1.Controls.Clear()
+        ' The old rows are disposed, and their tool tips dropped, so their handles do not pile up.
+        toolTip1.RemoveAll()
+        Do While TableLayoutPanel1.Controls.Count > 0
+            TableLayoutPanel1.Controls(0).Dispose()
+        Loop
         ' The eight absolute widths below add up to 40 + 140 + 80 + 120 + 125 + 125 + 50 + 30 =
         ' 835 pixels, before cell borders.
         TableLayoutPanel1.ColumnCount = 8
@@ -140,7 +144,7 @@ Partial Public Class MainForm
         Tot1OnOff(0).Size = New Size(20, 20)
         Tot1OnOff(0).TextAlign = ContentAlignment.MiddleCenter
         Tot1OnOff(0).Margin = New System.Windows.Forms.Padding(0, 0, 0, 0)
-        If ComPorts.allGiDevices(CurDevInd).Total1Mode = "D" Then
+        If CurDevInd >= 0 AndAlso ComPorts.allGiDevices(CurDevInd).Total1Mode = "D" Then
             Tot1OnOff(0).BackColor = Color.Red
             Tot1OnOff(0).Text = "D"
         Else
@@ -172,7 +176,7 @@ Partial Public Class MainForm
         Tot2OnOff(0).Size = New Size(20, 20)
         Tot2OnOff(0).TextAlign = ContentAlignment.MiddleCenter
         Tot2OnOff(0).Margin = New System.Windows.Forms.Padding(0, 0, 0, 0)
-        If ComPorts.allGiDevices(CurDevInd).Total2Mode = "D" Then
+        If CurDevInd >= 0 AndAlso ComPorts.allGiDevices(CurDevInd).Total2Mode = "D" Then
             Tot2OnOff(0).BackColor = Color.Red
             Tot2OnOff(0).Text = "D"
         Else
@@ -201,7 +205,7 @@ Partial Public Class MainForm
         AlmOnOff(0).Size = New System.Drawing.Size(20, 20)
         AlmOnOff(0).TextAlign = ContentAlignment.MiddleCenter
         AlmOnOff(0).Margin = New Padding(0, 0, 0, 0)
-        If ComPorts.allGiDevices(CurDevInd).FlowAlarmMode = "D" Then
+        If CurDevInd >= 0 AndAlso ComPorts.allGiDevices(CurDevInd).FlowAlarmMode = "D" Then
             AlmOnOff(0).BackColor = Color.Red
             AlmOnOff(0).Text = "D"
         Else

@@ -382,12 +382,6 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub DeviceSettingsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeviceSettingsToolStripMenuItem.Click
-        ' A hidden dialog loads nothing when shown again, so it is made anew; the panels it showed
-        ' are taken out first, since they live on for the next one.
-        If Not MeterSettingsDialog.Visible Then
-            MeterSettingsDialog.SplitContainer1.Panel2.Controls.Clear()
-            MeterSettingsDialog.Dispose()
-        End If
         MeterSettingsDialog.Show()
     End Sub
 
@@ -397,7 +391,6 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub LinTableToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LinTableToolStripMenuItem.Click
-        If Not LTCalibration.Visible Then LTCalibration.Dispose()
         LTCalibration.Show()
     End Sub
 

@@ -6,12 +6,19 @@ Public Class MeterSettingsDialog
 
         Me.Hide()
         ' The form is hidden rather than closed, so the instance and its panels stay alive for the
-        ' next showing.
+        ' next showing, which builds the tree again.
         TreeView1.Nodes.Clear()
 
     End Sub
 
-    Private Sub MeterSettingsDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MeterSettingsDialog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        ' The panels live on for the next dialog, so the one shown is taken out before the form
+        ' disposes its controls.
+        SplitContainer1.Panel2.Controls.Clear()
+    End Sub
+
+    Private Sub MeterSettingsDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        If Not Visible Then Exit Sub
 
         ' + binds tighter than &, so the zero-based index is incremented before concatenation;
         ' index 0 shows "Device Number: 1".

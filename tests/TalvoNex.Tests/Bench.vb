@@ -110,6 +110,18 @@ Public Class Bench
     End Function
 
     ''' <summary>
+    ''' Runs a test's steps while the program's culture writes numbers with a decimal comma.
+    ''' </summary>
+    Public Sub InCommaCulture(ByVal steps As Action)
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            steps()
+        Finally
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Opens the stand-in's port as a user does, by choosing it, unless it is open.
     ''' </summary>
     Public Sub Connect()

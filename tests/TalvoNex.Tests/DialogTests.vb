@@ -16,12 +16,13 @@ Public Class DialogTests
 
     <Fact>
     Public Sub AnalogCalibrationSequencesRunToTheirEnd()
+        Bench.InCommaCulture(AddressOf RunAnalogCalibrations)
+    End Sub
+
+    Private Sub RunAnalogCalibrations()
         Bench.ReadCurrent(1)
         Bench.Ui(Sub() Form.AnalogCalToolStripMenuItem.PerformClick())
-        ' The first run only reads the input and output types.
-        Bench.Post(Sub() Dialog(Of AnalogOutCalDialog)().btnStartCal1.PerformClick())
-        Bench.AnswerBox(DialogResult.OK)
-        Bench.WaitFor(Function() Dialog(Of AnalogOutCalDialog)().btnStartCal1.Enabled, "the input type")
+        ' The first run after opening reads the input and output types, then goes on.
         Bench.Post(Sub() Dialog(Of AnalogOutCalDialog)().btnStartCal1.PerformClick())
         Assert.Contains("Apply 5.0 Vdc", Bench.AnswerBox(DialogResult.OK))
         Assert.Contains("Apply 0.0 Vdc", Bench.AnswerBox(DialogResult.OK))
@@ -29,7 +30,9 @@ Public Class DialogTests
         Bench.AnswerBox(DialogResult.OK)
         Assert.InRange(Bench.Ui(Function() Val(Dialog(Of AnalogOutCalDialog)().lblSpanC1.Text)), 3990, 4010)
         Assert.InRange(Bench.Ui(Function() Val(Dialog(Of AnalogOutCalDialog)().lblOffsetC1.Text)), 90, 110)
+        Dim span As Double = Bench.Ui(Function() 1.0 / (Val(Dialog(Of AnalogOutCalDialog)().lblSpanC1.Text) - Val(Dialog(Of AnalogOutCalDialog)().lblOffsetC1.Text)))
         Bench.WaitFor(Function() Form.txtMonitor.Text.Contains("!01,MW:58"), "the input calibration written")
+        Assert.Contains("!01,mw,57," & span.ToString("#0.############", Globalization.CultureInfo.InvariantCulture) & vbCrLf, Bench.Ui(Function() Form.txtMonitor.Text))
 
         Bench.Ui(Sub() Dialog(Of AnalogOutCalDialog)().TabControl1.SelectedTab = Dialog(Of AnalogOutCalDialog)().TabPage2)
         Bench.Post(Sub() Dialog(Of AnalogOutCalDialog)().Button2.PerformClick())
@@ -39,6 +42,9 @@ Public Class DialogTests
         Assert.Contains("Output calibration has been completed", Bench.AnswerBox(DialogResult.OK))
         Bench.AnswerBox(DialogResult.OK)
         Bench.WaitFor(Function() Form.txtMonitor.Text.Contains("!01,MW:50"), "the output calibration written", 40)
+        ' 4000 at 19.9 mA and 400 at 4.1 mA give 3600 / 15.8 a mA and 400 - 4.1 * 3600 / 15.8.
+        Assert.Contains("!01,mw,49,227.848101265823" & vbCrLf, Bench.Ui(Function() Form.txtMonitor.Text))
+        Assert.Contains("!01,mw,50,-534.177215" & vbCrLf, Bench.Ui(Function() Form.txtMonitor.Text))
 
         Bench.Ui(Sub()
                      Dialog(Of AnalogOutCalDialog)().TabControl1.SelectedTab = Dialog(Of AnalogOutCalDialog)().TabPage1
@@ -58,11 +64,35 @@ Public Class DialogTests
         Dim lines As String() = Bench.Ui(Function() Dialog(Of EL_FromEE)().TextBox1.Lines)
         Assert.Equal("0", lines(0).Split(vbTab(0))(0))
         Assert.EndsWith(vbTab & "11" & vbTab & "POWER ON EVENT", lines(3))
+
+        Dim saved As String = IO.Path.Combine(IO.Path.GetTempPath(), "talvonex-test-" & Diagnostics.Process.GetCurrentProcess().Id & ".vel")
+        Bench.Post(Sub() Dialog(Of EL_FromEE)().Button1.PerformClick())
+        Bench.WaitFor(Function() Application.OpenForms.OfType(Of Form)().Any(Function(f) f.Modal), "the save box")
+        Bench.Ui(Sub()
+                     Dim box As Form = Application.OpenForms.OfType(Of Form)().Last(Function(f) f.Modal)
+                     Descendants(box).OfType(Of ComboBox)().First(Function(c) c.Text.StartsWith("TNX")).Text = saved
+                     Descendants(box).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+                 End Sub)
+        Assert.Contains("has been Saved", Bench.AnswerBox(DialogResult.OK))
+        Assert.Equal(lines.Where(Function(l) l <> "").ToArray(), IO.File.ReadAllLines(saved))
+        IO.File.Delete(saved)
+
+        ' A device with one event: the end index is 0.
+        Bench.Ui(Sub()
+                     Dialog(Of EL_FromEE)().NumericUpDown2.Value = 0
+                     Dialog(Of EL_FromEE)().Button3.PerformClick()
+                 End Sub)
+        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().EL_Loaded And ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, "the one event")
+        Assert.Equal(lines(0) & vbCrLf, Bench.Ui(Function() Dialog(Of EL_FromEE)().TextBox1.Text))
         Dim pdfs As Integer = PrintedFiles()
         Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button4.PerformClick())
         Bench.WaitFor(Function() PrintedFiles() > pdfs, "the printed log", 60)
         Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button2.PerformClick())
     End Sub
+
+    Private Shared Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
 
     Private Shared Function PrintedFiles() As Integer
         Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
@@ -106,18 +136,29 @@ Public Class DialogTests
                  End Sub)
         Bench.WaitFor(Function() ComPorts.allGiDevices(1).VolFlowUnits = "gal/min" And ComPorts.allGiDevices(1).PWM_FlowLinearizer = "E", "the U and SCL replies")
         Bench.WaitFor(Function() Dialog(Of LTCalibration)().TextBox1.Text = ComPorts.allPiDevices(1).VolFlow, "the flow monitor")
+        ' Units that the list does not hold are shown as the device gives them.
         Bench.Ui(Sub()
-                     Dialog(Of LTCalibration)().cmbVolUnits.SelectedItem = "litr/min"
                      Dialog(Of LTCalibration)().Button1.PerformClick()
-                     Form.LinTableToolStripMenuItem.PerformClick()
+                     ComPorts.SendComandToTxQueue("u,Nm^3/hr")
                  End Sub)
+        Bench.WaitFor(Function() ComPorts.allGiDevices(1).VolFlowUnits = "Nm^3/hr", "the unlisted units")
+        Bench.Ui(Sub() Form.LinTableToolStripMenuItem.PerformClick())
         Bench.WaitFor(Function() Not Dialog(Of LTCalibration)().EELoadActive, "the 22 points again")
         Assert.Equal("35.0", Bench.Ui(Function() Dialog(Of LTCalibration)().txtPFS(3).Text))
-        Bench.Ui(Sub() Dialog(Of LTCalibration)().Button1.PerformClick())
+        Assert.Equal("Nm^3/hr", Bench.Ui(Function() Dialog(Of LTCalibration)().lblEU.Text))
+        Bench.Ui(Sub()
+                     Dialog(Of LTCalibration)().Button1.PerformClick()
+                     ComPorts.SendComandToTxQueue("u,litr/min")
+                 End Sub)
+        Bench.WaitFor(Function() ComPorts.allGiDevices(1).VolFlowUnits = "litr/min", "the units back")
     End Sub
 
     <Fact>
     Public Sub LinearizationEntriesGoToTheirRowsAddressesWithinRange()
+        Bench.InCommaCulture(AddressOf WriteLinearizationEntries)
+    End Sub
+
+    Private Sub WriteLinearizationEntries()
         Bench.ReadCurrent(2)
         Bench.Ui(Sub() Form.LinTableToolStripMenuItem.PerformClick())
         Bench.WaitFor(Function() Not Dialog(Of LTCalibration)().EELoadActive, "the 22 points")

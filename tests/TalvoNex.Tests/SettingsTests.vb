@@ -20,6 +20,16 @@ Public Class SettingsTests
         Bench.WaitFor(Function() AER_Panel.GetInstance.Ulabels(11).Text = "X" And AER_Panel.GetInstance.Ulabels(0).Text = "O", "the events register")
         Bench.ShowSettingsNode("Pulse Output")
         Assert.IsType(Of PulseOutput)(Bench.ShownPanel())
+        ' Cancel hides the dialog, and closing disposes it; the menu shows it again with its tree
+        ' and its panels.
+        For Each closed As Boolean In {False, True}
+            Bench.Ui(Sub()
+                         If closed Then Application.OpenForms.OfType(Of MeterSettingsDialog)().First().Close() Else Application.OpenForms.OfType(Of MeterSettingsDialog)().First().btnCancel.PerformClick()
+                         Form.DeviceSettingsToolStripMenuItem.PerformClick()
+                     End Sub)
+            Bench.ShowSettingsNode("Flow Alarm")
+            Assert.IsType(Of FlowAlarmPanel)(Bench.ShownPanel())
+        Next
     End Sub
 
     <Fact>
@@ -34,6 +44,10 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub GeneralSettingsWritesWhatChanged()
+        Bench.InCommaCulture(AddressOf WriteGeneralSettings)
+    End Sub
+
+    Private Sub WriteGeneralSettings()
         Bench.ReadCurrent(5)
         Bench.ShowSettingsNode("General Settings")
         Bench.WaitFor(Function() FUC_Panel.GetInstance.RadioButton2.Checked And FUC_Panel.GetInstance.TextBox2P.Text = "FIC-05", "the general settings")
@@ -135,5 +149,59 @@ Public Class SettingsTests
 
         Reply("og", "OG:D,1.0,1.0,0,0,0,28.96,extra")
         Assert.Equal("28.96,extra", ComPorts.allGiDevices(0).OG_MW)
+    End Sub
+
+    ''' <summary>
+    ''' Hands a reply straight to its parser, after the command it answers, and returns the
+    ''' parser's verdict.
+    ''' </summary>
+    Private Function Parsed(ByVal command As String, ByVal parser As Func(Of ComPorts, String, Boolean), ByVal text As String) As Boolean
+        Return Bench.Ui(Function()
+                            Form.UserPort1.GetTxCommandInfo(command)
+                            Return parser(Form.UserPort1, text)
+                        End Function)
+    End Function
+
+    <Fact>
+    Public Sub ReplyParsersTakeEveryFieldOfAWholeReply()
+        Bench.Connect()
+        Dim flowAlarm As FlowAlarmPanel = FlowAlarmPanel.panelInstance
+        Dim tempAlarm As TempAlarmPanel = TempAlarmPanel.panelInstance
+        Bench.Ui(Sub()
+                     Form.CurDevInd = 0
+                     FlowAlarmPanel.panelInstance = Nothing
+                     TempAlarmPanel.panelInstance = Nothing
+                     SEM_Panel.GetInstance()
+                 End Sub)
+        Try
+            ' The latches are stored with their panels closed.
+            Assert.True(Parsed("a,s", Function(p, r) p.Process_A_Message(r), "AS:E,80,20,5,1"))
+            Assert.True(Parsed("ta,s", Function(p, r) p.Process_TA_Message(r), "TAS:E,0,60,10,1"))
+            Assert.True(Parsed("pa,s", Function(p, r) p.Process_PA_Message(r), "PAS:E,0,100000,5,1"))
+            Assert.True(ComPorts.allGiDevices(0).FlowAlarmLatch And ComPorts.allGiDevices(0).TempAlarmLatch And ComPorts.allGiDevices(0).PresAlarmLatch)
+            Parsed("a,a,1", Function(p, r) p.Process_A_Message(r), "AA:1")
+            Assert.Equal("5", ComPorts.allGiDevices(0).FlowAlarmDelay)
+            Assert.True(Parsed("a,c,90,10", Function(p, r) p.Process_A_Message(r), "AC:90,10"))
+
+            Assert.True(Parsed("t,1,s", Function(p, r) p.Process_T_Message(r), "T1S:E,0,0.0,1000.000,030,0,060"))
+            Assert.True(Parsed("t,1,c,10,500", Function(p, r) p.Process_T_Message(r), "T1C:10,500"))
+            Assert.True(Parsed("t,1,m,U", Function(p, r) p.Process_T_Message(r), "T1M:U"))
+            Assert.Equal("U", ComPorts.allGiDevices(0).Total1CountDirection)
+
+            Assert.True(Parsed("sl,m", Function(p, r) p.Process_SL_Message(r), "SLM:0005"))
+            Assert.True(Bench.Ui(Function() SEM_Panel.GetInstance.chkMask(2).Checked And Not SEM_Panel.GetInstance.chkMask(1).Checked))
+            Assert.False(Parsed("sl,r", Function(p, r) p.Process_SL_Message(r), "EMPTY"))
+            Assert.True(Parsed("ps,a", Function(p, r) p.Process_PS_Message(r), "PSA:0005"))
+            Assert.True(Parsed("f", Function(p, r) p.Process_F_Message(r), "12.5"))
+
+            ' Garbled hex is refused, not thrown.
+            Assert.False(Parsed("de", Function(p, r) p.Process_DE_Message(r), "DE:0G"))
+            Assert.False(Parsed("dm", Function(p, r) p.Process_DM_Message(r), "DM:123456789"))
+        Finally
+            Bench.Ui(Sub()
+                         FlowAlarmPanel.panelInstance = flowAlarm
+                         TempAlarmPanel.panelInstance = tempAlarm
+                     End Sub)
+        End Try
     End Sub
 End Class
