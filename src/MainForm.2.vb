@@ -29,11 +29,7 @@ Partial Public Class MainForm
         GroupBox1.Visible = True
         ' Layout is held until ResumeLayout at the end, so the whole table is laid out once.
         TableLayoutPanel1.SuspendLayout()
-        ' The old rows are disposed, and their tool tips dropped, so their handles do not pile up.
-        toolTip1.RemoveAll()
-        Do While TableLayoutPanel1.Controls.Count > 0
-            TableLayoutPanel1.Controls(0).Dispose()
-        Loop
+        ClearTableLayout()
         ' The eight absolute widths below add up to 40 + 140 + 80 + 120 + 125 + 125 + 50 + 30 =
         ' 835 pixels, before cell borders.
         TableLayoutPanel1.ColumnCount = 8

@@ -356,6 +356,17 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
+    ''' Takes the old rows out of the table before it is built again. They are disposed, and their
+    ''' tool tips dropped, so their handles do not pile up.
+    ''' </summary>
+    Private Sub ClearTableLayout()
+        toolTip1.RemoveAll()
+        Do While TableLayoutPanel1.Controls.Count > 0
+            TableLayoutPanel1.Controls(0).Dispose()
+        Loop
+    End Sub
+
+    ''' <summary>
     ''' Shows a device's latest process info in a row of the table.
     ''' </summary>
     Private Sub RefreshRow(ByVal row As Integer, ByVal devIndex As Integer)

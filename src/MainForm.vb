@@ -55,11 +55,7 @@ Partial Class MainForm
         ' Layout stays suspended while the table is rebuilt and resumes at the end, so the panel
         ' is not laid out again after every added control.
         TableLayoutPanel1.SuspendLayout()
-        ' The old rows are disposed, and their tool tips dropped, so their handles do not pile up.
-        toolTip1.RemoveAll()
-        Do While TableLayoutPanel1.Controls.Count > 0
-            TableLayoutPanel1.Controls(0).Dispose()
-        Loop
+        ClearTableLayout()
         ' Eight columns, numbered 0 to 7; the column numbers passed to Controls.Add below must
         ' stay within this range.
         TableLayoutPanel1.ColumnCount = 8

@@ -56,11 +56,9 @@ Public Class DialogTests
 
     <Fact>
     Public Sub EventsLogLoadsAndPrintsTheDevicesRecords()
-        Bench.ReadCurrent(1)
-        Bench.Ui(Sub() Form.EventsLogToolStripMenuItem.PerformClick())
-        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().NumericUpDown2.Value >= 3, "the SLS reply")
+        OpenEventsLog()
         Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button3.PerformClick())
-        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().EL_Loaded And ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, "the events")
+        WaitForLoadedEvents("the events")
         Dim lines As String() = Bench.Ui(Function() Dialog(Of EL_FromEE)().TextBox1.Lines)
         Assert.Equal("0", lines(0).Split(vbTab(0))(0))
         Assert.EndsWith(vbTab & "11" & vbTab & "POWER ON EVENT", lines(3))
@@ -82,12 +80,25 @@ Public Class DialogTests
                      Dialog(Of EL_FromEE)().NumericUpDown2.Value = 0
                      Dialog(Of EL_FromEE)().Button3.PerformClick()
                  End Sub)
-        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().EL_Loaded And ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, "the one event")
+        WaitForLoadedEvents("the one event")
         Assert.Equal(lines(0) & vbCrLf, Bench.Ui(Function() Dialog(Of EL_FromEE)().TextBox1.Text))
         Dim pdfs As Integer = PrintedFiles()
         Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button4.PerformClick())
         Bench.WaitFor(Function() PrintedFiles() > pdfs, "the printed log", 60)
         Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button2.PerformClick())
+    End Sub
+
+    ''' <summary>
+    ''' Opens the events log of device 1 from the menu and waits for the count of its events.
+    ''' </summary>
+    Private Sub OpenEventsLog()
+        Bench.ReadCurrent(1)
+        Bench.Ui(Sub() Form.EventsLogToolStripMenuItem.PerformClick())
+        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().NumericUpDown2.Value >= 3, "the SLS reply")
+    End Sub
+
+    Private Sub WaitForLoadedEvents(ByVal what As String)
+        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().EL_Loaded And ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, what)
     End Sub
 
     Private Shared Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
@@ -102,9 +113,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub EventsLogTakesEmptySlotsOnlyWhenAllDataIsAsked()
-        Bench.ReadCurrent(1)
-        Bench.Ui(Sub() Form.EventsLogToolStripMenuItem.PerformClick())
-        Bench.WaitFor(Function() Dialog(Of EL_FromEE)().NumericUpDown2.Value >= 3, "the SLS reply")
+        OpenEventsLog()
         For Each allData As Boolean In {False, True}
             Bench.Ui(Sub()
                          Dim log As EL_FromEE = Dialog(Of EL_FromEE)()
@@ -114,7 +123,7 @@ Public Class DialogTests
                          log.RadioButton1.Checked = Not allData
                          log.Button3.PerformClick()
                      End Sub)
-            Bench.WaitFor(Function() Dialog(Of EL_FromEE)().EL_Loaded And ComPorts.TxQueueTailIndex = 0 And Form.UserPort1.ReadyToTransmit, "the slots")
+            WaitForLoadedEvents("the slots")
             Assert.Equal(If(allData, "100" & vbTab & vbTab & vbTab & vbTab & "EMPTY" & vbCrLf & "101" & vbTab & vbTab & vbTab & vbTab & "EMPTY" & vbCrLf, ""), Bench.Ui(Function() Dialog(Of EL_FromEE)().TextBox1.Text))
         Next
         Bench.Ui(Sub() Dialog(Of EL_FromEE)().Button2.PerformClick())
