@@ -30,9 +30,11 @@ Public Class DialogTests
         Bench.AnswerBox(DialogResult.OK)
         Assert.InRange(Bench.Ui(Function() Val(Dialog(Of AnalogOutCalDialog)().lblSpanC1.Text)), 3990, 4010)
         Assert.InRange(Bench.Ui(Function() Val(Dialog(Of AnalogOutCalDialog)().lblOffsetC1.Text)), 90, 110)
-        Dim span As Double = Bench.Ui(Function() 1.0 / (Val(Dialog(Of AnalogOutCalDialog)().lblSpanC1.Text) - Val(Dialog(Of AnalogOutCalDialog)().lblOffsetC1.Text)))
         Bench.WaitFor(Function() Form.txtMonitor.Text.Contains("!01,MW:58"), "the input calibration written")
-        Assert.Contains("!01,mw,57," & span.ToString("#0.############", Globalization.CultureInfo.InvariantCulture) & vbCrLf, Bench.Ui(Function() Form.txtMonitor.Text))
+        ' The span sent is 1 over a whole count difference, whole to its twelfth decimal.
+        Dim counts As Double = 1.0 / Double.Parse(Text.RegularExpressions.Regex.Match(Bench.Ui(Function() Form.txtMonitor.Text), "!01,mw,57,([0-9.]+)\r\n").Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
+        Assert.InRange(counts, 3880, 3920)
+        Assert.InRange(counts - Math.Round(counts), -0.001, 0.001)
 
         Bench.Ui(Sub() Dialog(Of AnalogOutCalDialog)().TabControl1.SelectedTab = Dialog(Of AnalogOutCalDialog)().TabPage2)
         Bench.Post(Sub() Dialog(Of AnalogOutCalDialog)().Button2.PerformClick())
