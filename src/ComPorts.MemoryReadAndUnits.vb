@@ -3,7 +3,6 @@ Option Explicit On
 Imports System
 Imports System.IO.Ports
 Imports System.Convert
-Imports TestTio
 Imports System.Net.Mail
 Imports System.Math
 Imports System.Reflection

@@ -329,7 +329,7 @@ Partial Public Class ComPorts
     End Function
 
 
-    ' **********************************  WriteCompleted() Start. RS-232 Process Case 12 in 2. ********************************************
+    ' **********************************  WriteCompleted() Start. ********************************************
     Friend Sub WriteCompleted(ByVal ar As IAsyncResult)
         Dim ch As String = "!"
         ' AsyncState holds the timestamp string passed from ProcessTxQueue, not a port name.
