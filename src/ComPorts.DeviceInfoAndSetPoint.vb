@@ -25,10 +25,10 @@ Partial Public Class ComPorts
  
         Delim = InStr(Reply, ":")
 
-        Dim FP_Visible As Boolean
+        Dim PanelClosed As Boolean
         ' True when no CopyFilePanel instance exists; the panel labels below are written only when
         ' it is False.
-        FP_Visible = (CopyFilePanel.panelInstance Is Nothing)
+        PanelClosed = (CopyFilePanel.panelInstance Is Nothing)
         MaxArgNum = 6
         Condition = (Delim > 0)
         If (Condition) Then
@@ -73,7 +73,7 @@ Partial Public Class ComPorts
                         End If
                     End If
 
-                    Condition = (FP_Visible = False)
+                    Condition = (PanelClosed = False)
                     If (Condition) Then
                         CopyFilePanel.GetInstance.lblMeterFullScale.Text = allGiDevices(MainForm.CurDevInd).FullScaleFlow
                     End If
@@ -111,7 +111,7 @@ Partial Public Class ComPorts
                         End If
 
 
-                        Condition = (FP_Visible = False)
+                        Condition = (PanelClosed = False)
                         If (Condition) Then
                             CopyFilePanel.GetInstance.lblDeviceFunction.Text = (allGiDevices(MainForm.CurDevInd).DeviceFunction)
                         End If
@@ -141,7 +141,7 @@ Partial Public Class ComPorts
                                 End If
                             End If
 
-                            Condition = (FP_Visible = False)
+                            Condition = (PanelClosed = False)
                             If (Condition) Then
                                 CopyFilePanel.GetInstance.lblTPOption.Text = (allGiDevices(MainForm.CurDevInd).TPoption)
                             End If
@@ -289,10 +289,10 @@ Partial Public Class ComPorts
         Dim ArgCount, MaxArgNum As Integer
         Dim ctrl_sp As Control
         Dim tmpDevID As Integer
-        Dim FP_Visible As Boolean
+        Dim PanelClosed As Boolean
 
-        FP_Visible = False
-        FP_Visible = (FF_Panel.panelInstance Is Nothing)
+        PanelClosed = False
+        PanelClosed = (FF_Panel.panelInstance Is Nothing)
 
         Delim = InStr(Reply, ":")
 

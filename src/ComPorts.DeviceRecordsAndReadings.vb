@@ -13,7 +13,7 @@ Partial Public Class ComPorts
 
     ''' <summary>
     ''' Settings are kept as reply text, apart from the flags and limits declared with other types.
-    ''' RS845Address becomes the current address when polling moves to a device.
+    ''' RS485Address becomes the current address when polling moves to a device.
     ''' </summary>
     Public Structure DeviceGeneralInfo
         Public FullScaleFlow As String
@@ -44,8 +44,8 @@ Partial Public Class ComPorts
         Public FlowAlarmDelay As String
         Public FlowAlarmAudible As String
         Public FlowAlarmLatch As Boolean
-        'RS845
-        Public RS845Address As String
+        'RS485
+        Public RS485Address As String
         '------------------------
         'SAL command class
         Public HighTempAlarmLimit As String
@@ -202,53 +202,53 @@ Partial Public Class ComPorts
     ''' fields are present.
     ''' </summary>
     Friend Function Process_PI_Message(ByVal Reply As String) As Boolean
-        Dim revNum As Integer
+        Dim FieldCount As Integer
 
-        Dim returnValue As String
-        Dim strWork As String
+        Dim Field As String
+        Dim Delimiter As String
         Dim index As Integer
         Dim ArgNumExpect As Integer = 5
 
         Process_PI_Message = False
-        strWork = ","
+        Delimiter = ","
         Dim CalibrationPanelModeOn As Boolean = CopyFilePanel.panelInstance Is Nothing
 
-        index = InStr(Reply, strWork)
+        index = InStr(Reply, Delimiter)
         If index > 0 Then
             ' Each field is stored as soon as it is found. If a reply is cut short, the earlier
             ' fields are overwritten and the later ones keep the previous reply's values.
-            returnValue = Left(Reply, index - 1)
-            allPiDevices(MainForm.CurDevInd).VolFlow = returnValue
+            Field = Left(Reply, index - 1)
+            allPiDevices(MainForm.CurDevInd).VolFlow = Field
 
             Reply = Mid(Reply, index + 1)
-            revNum = revNum + 1
-            index = InStr(Reply, strWork)
+            FieldCount = FieldCount + 1
+            index = InStr(Reply, Delimiter)
             If index > 0 Then
-                returnValue = Left(Reply, index - 1)
-                allPiDevices(MainForm.CurDevInd).Total1Reading = returnValue
+                Field = Left(Reply, index - 1)
+                allPiDevices(MainForm.CurDevInd).Total1Reading = Field
 
                 Reply = Mid(Reply, index + 1)
-                revNum = revNum + 1
-                index = InStr(Reply, strWork)
+                FieldCount = FieldCount + 1
+                index = InStr(Reply, Delimiter)
                 If index > 0 Then
-                    returnValue = Left(Reply, index - 1)
-                    allPiDevices(MainForm.CurDevInd).Total2Reading = returnValue
+                    Field = Left(Reply, index - 1)
+                    allPiDevices(MainForm.CurDevInd).Total2Reading = Field
 
                     Reply = Mid(Reply, index + 1)
-                    revNum = revNum + 1
-                    index = InStr(Reply, strWork)
+                    FieldCount = FieldCount + 1
+                    index = InStr(Reply, Delimiter)
                     If index > 0 Then
-                        returnValue = Left(Reply, index - 1)
-                        allPiDevices(MainForm.CurDevInd).FlowAlarmReading = returnValue
+                        Field = Left(Reply, index - 1)
+                        allPiDevices(MainForm.CurDevInd).FlowAlarmReading = Field
 
                         Reply = Mid(Reply, index + 1)
-                        revNum = revNum + 1
+                        FieldCount = FieldCount + 1
                         ' The fifth field is the rest of the reply, including any further commas.
                         ' An empty fifth field fails the reply even though the first four fields
                         ' are already stored.
                         If Len(Reply) > 0 Then
                             allPiDevices(MainForm.CurDevInd).DiagnosticEventReg = Reply
-                            revNum += 1
+                            FieldCount += 1
                             ' The table is refreshed and polling moves on only when polling of all
                             ' devices is active and the devices are synchronized. Otherwise the
                             ' reply is just stored.
@@ -288,7 +288,7 @@ Partial Public Class ComPorts
                                     ' Any later use of CurDevInd in this call refers to that
                                     ' device, not the one whose reply was just stored.
                                     MainForm.CurDevInd = MainForm.AllPIDevIndexes(MainForm.AllDev)
-                                    MainForm.strCurrentAddress = allGiDevices(MainForm.CurDevInd).RS845Address
+                                    MainForm.strCurrentAddress = allGiDevices(MainForm.CurDevInd).RS485Address
                                     ' In polling mode, this function restarts the poll timer only
                                     ' after a complete five-field reply.
                                     MainForm.tmrAllPIRead.Start()
@@ -315,7 +315,7 @@ Partial Public Class ComPorts
             Exit Function
         End If
         'end of device's PI message
-        If revNum = ArgNumExpect Then
+        If FieldCount = ArgNumExpect Then
             Process_PI_Message = True
         End If
     End Function
@@ -328,18 +328,18 @@ Partial Public Class ComPorts
         Dim strCommand, strTemp, dataField As String  'this cmd response come from PSM ? R64
         Dim dataInt As Integer
         Dim indx, leng As Integer
-        Dim revNum, ArgNumExpect As Integer
+        Dim FieldCount, ArgNumExpect As Integer
         Dim validate, bitValue As Integer
         Dim strDelimiter As String
         Dim MaskString As String
         Dim messageOk As Boolean
-        Dim DatLogPanelModeOn As Boolean = False
+        Dim PanelClosed As Boolean = False
 
         messageOk = False
         strDelimiter = ":"
         ' True means the data-log panel is not open. The panel controls below are touched only
         ' when this is False.
-        DatLogPanelModeOn = DataLog_Panel.panelInstance Is Nothing
+        PanelClosed = DataLog_Panel.panelInstance Is Nothing
         ' Arguments(0) holds the letter of the query. The reply must start with "PS" plus the same
         ' letter in upper case, followed by a colon.
         Select Case myCommandInfo.Arguments(0)
@@ -356,7 +356,7 @@ Partial Public Class ComPorts
                             ' itself is updated only for a one-argument command while the panel is
                             ' open.
                             If myCommandInfo.NumOfArg = 1 Then
-                                If DatLogPanelModeOn = False Then
+                                If PanelClosed = False Then
                                     ' Any value other than "E" selects the other option.
                                     If dataField = "E" Then
                                         DataLog_Panel.GetInstance.RadioButton1.Checked = True
@@ -365,7 +365,7 @@ Partial Public Class ComPorts
                                     End If
                                 End If
                             End If
-                            revNum += 1
+                            FieldCount += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
                             Return messageOk
@@ -389,7 +389,7 @@ Partial Public Class ComPorts
                         If Len(dataField) > 0 Then   'PSLoop
                             allGiDevices(MainForm.CurDevInd).PSP_Loop = dataField
                             If myCommandInfo.NumOfArg = 1 Then
-                                If DatLogPanelModeOn = False Then
+                                If PanelClosed = False Then
                                     If dataField = "E" Then
                                         DataLog_Panel.GetInstance.RadioButton4.Checked = True
                                     Else
@@ -397,7 +397,7 @@ Partial Public Class ComPorts
                                     End If
                                 End If
                             End If
-                            revNum += 1
+                            FieldCount += 1
                         Else
                             Console.WriteLine("Data Field #1is missing")
                             Return messageOk
@@ -427,7 +427,7 @@ Partial Public Class ComPorts
                             End If
 
                             If myCommandInfo.NumOfArg = 1 Then
-                                If DatLogPanelModeOn = False Then
+                                If PanelClosed = False Then
                                     If dataField = "R" Then
                                         DataLog_Panel.GetInstance.CheckBox1.Checked = True
                                     Else
@@ -435,7 +435,7 @@ Partial Public Class ComPorts
                                     End If
                                 End If
                             End If
-                            revNum += 1
+                            FieldCount += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
                             Return messageOk
@@ -480,7 +480,7 @@ Partial Public Class ComPorts
                                         PSPsetPoint(SP_Num) = MaskString
                                         PSPtime(SP_Num) = strTemp
                                         If myCommandInfo.NumOfArg = 2 Then
-                                            If DatLogPanelModeOn = False Then
+                                            If PanelClosed = False Then
                                                 DataLog_Panel.GetInstance.SPText(SP_Num).Text = PSPsetPoint(SP_Num)
                                                 DataLog_Panel.GetInstance.TimeText(SP_Num).Text = PSPtime(SP_Num)
                                             End If
@@ -494,7 +494,7 @@ Partial Public Class ComPorts
                                     Return messageOk
                                 End If
                             End If
-                            revNum += 1
+                            FieldCount += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
                             Return messageOk
@@ -519,7 +519,7 @@ Partial Public Class ComPorts
                             ' The mask text is stored even when the panel is closed; it is only
                             ' decoded when the panel is open.
                             allGiDevices(MainForm.CurDevInd).PSP_Mask = dataField
-                            If DatLogPanelModeOn = False Then
+                            If PanelClosed = False Then
                                 ' convert dataField into Hexadecimal value 
                                 MaskString = "&H" & dataField
                                 If myCommandInfo.NumOfArg = 1 Then
@@ -537,7 +537,7 @@ Partial Public Class ComPorts
                                     Next dataInt
                                 End If
                             End If
-                            revNum += 1
+                            FieldCount += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
                             Return messageOk
@@ -552,7 +552,7 @@ Partial Public Class ComPorts
                 End If
         End Select
 
-        If revNum = ArgNumExpect Then
+        If FieldCount = ArgNumExpect Then
             messageOk = True
         End If
         Return messageOk
@@ -651,7 +651,7 @@ Partial Public Class ComPorts
     ''' screens.
     ''' </summary>
     Friend Function Process_F_Message(ByVal Reply As String) As Boolean
-        Dim revNum As Integer
+        Dim FieldCount As Integer
         Dim messageOk As Boolean
         Dim CalibrationPanelModeOn As Boolean
 
@@ -678,13 +678,13 @@ Partial Public Class ComPorts
                 ' at most five.
                 Mixture.lblCurFlowRate(devIndx).Text = Format(Val(Mixture.lblMaxFlow(devIndx).Text) * Val(Reply) / 100, "###0.0####")
             End If
-            revNum += 1
+            FieldCount += 1
         Else
             Console.WriteLine("Data Field is missing")
             Return messageOk
         End If
 
-        If revNum = ArgNumExpect Then
+        If FieldCount = ArgNumExpect Then
             messageOk = True
         End If
         Return messageOk

@@ -19,17 +19,17 @@ Partial Public Class ComPorts
         Dim i, j As Integer
         Dim Temp_Str As String
         Dim delimpos, intMask As Integer
-        Dim W_Panel_Avail, S_Panel_Avail As Boolean
+        Dim SEL_PanelClosed, SEM_PanelClosed As Boolean
         Dim delimit As String = ":"
         Dim payload As String
         Dim ExpectedNumOfMsgParts As Integer
 
-        W_Panel_Avail = False
-        S_Panel_Avail = False
-        ' Each flag is True when no panel instance exists. The "Not W_Panel_Avail" and "Not
-        ' S_Panel_Avail" guards below therefore run the panel writes only while a panel is open.
-        W_Panel_Avail = (SEL_Panel.panelInstance Is Nothing)
-        S_Panel_Avail = (SEM_Panel.panelInstance Is Nothing)
+        SEL_PanelClosed = False
+        SEM_PanelClosed = False
+        ' Each flag is True when no panel instance exists. The "Not SEL_PanelClosed" and "Not
+        ' SEM_PanelClosed" guards below therefore run the panel writes only while a panel is open.
+        SEL_PanelClosed = (SEL_Panel.panelInstance Is Nothing)
+        SEM_PanelClosed = (SEM_Panel.panelInstance Is Nothing)
 
 
         Select Case myCommandInfo.Arguments(0)
@@ -50,7 +50,7 @@ Partial Public Class ComPorts
                             ' The index is stored as sent, but the controls are one lower. For
                             ' "SLS:5,20", SEL_CI is "5", both up-downs get 4 and SEL_RC is "20".
                             EL_FromEE.NumericUpDown2.Value = CInt(Val(Temp_Str)) - 1
-                            If Not W_Panel_Avail Then
+                            If Not SEL_PanelClosed Then
                                 SEL_Panel.GetInstance.lblSEL_CI.Text = Temp_Str
                                 Dim intval As Integer
                                 intval = Val(Temp_Str)
@@ -70,7 +70,7 @@ Partial Public Class ComPorts
 
                             If Len(Temp_Str) > 0 Then
                                 allGiDevices(MainForm.CurDevInd).SEL_RC = Temp_Str
-                                If Not W_Panel_Avail Then SEL_Panel.GetInstance.lblSEL_RC.Text = Temp_Str
+                                If Not SEL_PanelClosed Then SEL_Panel.GetInstance.lblSEL_RC.Text = Temp_Str
                                 i += 1
                             Else
                                 Console.WriteLine("Data Field #2 is missing")
@@ -103,7 +103,7 @@ Partial Public Class ComPorts
                                 Temp_Str = "&H" & payload
                                 intMask = CInt(Temp_Str)
 
-                                If Not S_Panel_Avail Then
+                                If Not SEM_PanelClosed Then
                                     Dim m As Byte
                                     ' Only bits 0 to 15 are shown. Higher mask bits are ignored.
                                     For m = 0 To 15
@@ -142,7 +142,7 @@ Partial Public Class ComPorts
 
                                 Temp_Str = "&H" & payload
                                 intMask = CInt(Temp_Str)
-                                If Not W_Panel_Avail Then
+                                If Not SEL_PanelClosed Then
                                     Dim m As Byte
                                     For m = 0 To 15
                                         Dim bitmaskVal As Integer = CInt(1 << m)
@@ -183,7 +183,7 @@ Partial Public Class ComPorts
                         allGiDevices(MainForm.CurDevInd).SEL_Date = ""
                         allGiDevices(MainForm.CurDevInd).SEL_Time = ""
                         allGiDevices(MainForm.CurDevInd).SEL_Code = ""
-                        If Not W_Panel_Avail Then
+                        If Not SEL_PanelClosed Then
                             SEL_Panel.GetInstance.lblDate.Text = ""
                             SEL_Panel.GetInstance.lblTime.Text = ""
                             SEL_Panel.GetInstance.lblEventCode.Text = ""
@@ -220,7 +220,7 @@ Partial Public Class ComPorts
                             Temp_Str = Microsoft.VisualBasic.Left(Reply, delimpos - 1)
                             allGiDevices(MainForm.CurDevInd).SEL_Date = Temp_Str
                             EL_FromEE.allELRecords(EIndex).EL_Date = Temp_Str
-                            If Not W_Panel_Avail Then
+                            If Not SEL_PanelClosed Then
                                 SEL_Panel.GetInstance.lblDate.Text = Temp_Str
                             End If
                             i += 1
@@ -231,7 +231,7 @@ Partial Public Class ComPorts
                                 Temp_Str = Microsoft.VisualBasic.Left(payload, delimpos - 1)
                                 allGiDevices(MainForm.CurDevInd).SEL_Time = Temp_Str
                                 EL_FromEE.allELRecords(EIndex).EL_Time = Temp_Str
-                                If Not W_Panel_Avail Then
+                                If Not SEL_PanelClosed Then
                                     SEL_Panel.GetInstance.lblTime.Text = Temp_Str
                                 End If
                                 i += 1
@@ -264,7 +264,7 @@ Partial Public Class ComPorts
                                                 ' Val of the code indexes EventCodeDesc. "12"
                                                 ' selects entry 12.
                                                 EL_FromEE.allELRecords(EIndex).EventDescription = EventCodeDesc(Val(Temp_Str))
-                                                If Not W_Panel_Avail Then
+                                                If Not SEL_PanelClosed Then
                                                     SEL_Panel.GetInstance.lblEventCode.Text = Temp_Str
                                                     SEL_Panel.GetInstance.lblEventDesc.Text = EventCodeDesc(Val(Temp_Str))
                                                 End If
@@ -321,7 +321,7 @@ Partial Public Class ComPorts
                                 ' The mode is stored regardless. The panel is synced only for a
                                 ' single-argument command.
                                 If Me.myCommandInfo.NumOfArg = 1 Then
-                                    If Not W_Panel_Avail Then
+                                    If Not SEL_PanelClosed Then
                                         If payload = "E" Then
                                             SEL_Panel.GetInstance.RadioButton1.Checked = True
                                             SEL_Panel.GetInstance.RadioButton2.Checked = False
@@ -369,15 +369,15 @@ exit_SL_Msges:
         Dim i, j As Integer
         Dim Temp_Str As String
         Dim delimpos, intMask As Integer
-        Dim LCD_Panel_Avail As Boolean
+        Dim PanelClosed As Boolean
         Dim delimit As String = ":"
         Dim payload As String
         Dim ExpectedNumOfMsgParts As Integer
 
-        LCD_Panel_Avail = False
+        PanelClosed = False
         ' True when no LCD_Panel instance exists. The panel writes below run only while one is
         ' open.
-        LCD_Panel_Avail = (LCD_Panel.panelInstance Is Nothing)
+        PanelClosed = (LCD_Panel.panelInstance Is Nothing)
         Select Case myCommandInfo.Arguments(0)
             Case "m"
                 ExpectedNumOfMsgParts = 1
@@ -391,7 +391,7 @@ exit_SL_Msges:
                             ' single-argument command.
                             allGiDevices(MainForm.CurDevInd).LCD_SM = payload
                             If Me.myCommandInfo.NumOfArg = 1 Then
-                                If Not LCD_Panel_Avail Then
+                                If Not PanelClosed Then
                                     ' "S" selects item 0. Any other non-empty value selects item
                                     ' 1.
                                     If payload = "S" Then
@@ -430,7 +430,7 @@ exit_SL_Msges:
 
                             If Me.myCommandInfo.NumOfArg = 1 Then
 
-                                If Not LCD_Panel_Avail Then
+                                If Not PanelClosed Then
                                     ' A value outside the control's Minimum to Maximum range makes
                                     ' this assignment throw.
                                     LCD_Panel.GetInstance.NumericUpDown1.Value = CInt(Val(payload))
@@ -465,7 +465,7 @@ exit_SL_Msges:
 
                             If Me.myCommandInfo.NumOfArg = 1 Then
 
-                                If Not LCD_Panel_Avail Then
+                                If Not PanelClosed Then
                                     LCD_Panel.GetInstance.NumLCDContrast.Value = CInt(Val(payload))
                                 End If
                             End If
@@ -498,7 +498,7 @@ exit_SL_Msges:
 
                             If Me.myCommandInfo.NumOfArg = 1 Then
 
-                                If Not LCD_Panel_Avail Then
+                                If Not PanelClosed Then
                                     LCD_Panel.GetInstance.NumLCD_BL.Value = CInt(Val(payload))
                                 End If
                             End If
@@ -529,7 +529,7 @@ exit_SL_Msges:
                             ' malformed value throws only then.
                             allGiDevices(MainForm.CurDevInd).LCD_Mask = payload
 
-                            If Not LCD_Panel_Avail Then
+                            If Not PanelClosed Then
                                 Temp_Str = "&H" & payload
                                 If Me.myCommandInfo.NumOfArg = 1 Then
                                     intMask = CInt(Temp_Str)

@@ -4,19 +4,19 @@ Partial Public Class ComPorts
 
     Friend Function Process_A_Message(ByVal Reply As String) As Boolean
         Dim ReturnValue As Boolean = False
-        Dim Stime As String
+        Dim Field As String
         Dim Rest As String
-        Dim s As String
+        Dim Delimiter As String
         Dim ExpectedNum As Integer
         Dim CommaInd As Integer
-        Dim Ind As Integer
-        Dim m_raw_design As Boolean
+        Dim FieldCount As Integer
+        Dim PanelClosed As Boolean
 
         ' Every reply first splits its header from its values at ":". The "s" and "c" branches
-        ' then reuse s as "," to split the value list.
-        s = ":" 'One Parameter reply delimited with ":" e.g.    @1008A,r:1234
-        m_raw_design = False
-        m_raw_design = (FlowAlarmPanel.panelInstance Is Nothing)
+        ' then reuse Delimiter as "," to split the value list.
+        Delimiter = ":" 'One Parameter reply delimited with ":" e.g.    @1008A,r:1234
+        PanelClosed = False
+        PanelClosed = (FlowAlarmPanel.panelInstance Is Nothing)
 
         ' A command letter with no matching Case, or a NumOfArg that differs from its branch's
         ' count, parses nothing and returns False.
@@ -25,23 +25,23 @@ Partial Public Class ComPorts
                 If myCommandInfo.NumOfArg = 1 Then
                     ExpectedNum = 5
                     ' InStr is 1-based and returns 0 when the delimiter is absent. For
-                    ' "AS:E,80,20,5,1", CommaInd is 3, Stime is "AS" and Rest becomes
+                    ' "AS:E,80,20,5,1", CommaInd is 3, Field is "AS" and Rest becomes
                     ' "E,80,20,5,1".
-                    CommaInd = InStr(Reply, s)
+                    CommaInd = InStr(Reply, Delimiter)
                     If CommaInd > 0 Then
-                        Stime = Left$(Reply, CommaInd - 1)
-                        If Stime = "AS" Then
+                        Field = Left$(Reply, CommaInd - 1)
+                        If Field = "AS" Then
                             'Get Setup values 'Response: "AS:ALMD,HFA,LFA,DELA,ALML"
                             Rest = Mid(Reply, CommaInd + 1)
-                            s = ","
-                            CommaInd = InStr(Rest, s) ' (comma)
+                            Delimiter = ","
+                            CommaInd = InStr(Rest, Delimiter) ' (comma)
                             If CommaInd > 0 Then
-                                Stime = Left$(Rest, CommaInd - 1)
+                                Field = Left$(Rest, CommaInd - 1)
                                 ' The mode is stored as raw text. The panel treats only "E" as
                                 ' enabled, and anything else shows as disabled.
-                                allGiDevices(MainForm.CurDevInd).FlowAlarmMode = Stime
-                                If Not m_raw_design Then
-                                    If Stime = "E" Then
+                                allGiDevices(MainForm.CurDevInd).FlowAlarmMode = Field
+                                If Not PanelClosed Then
+                                    If Field = "E" Then
                                         FlowAlarmPanel.GetInstance.RadioButton1.Checked = True
                                         FlowAlarmPanel.GetInstance.lblAlarmStatus.Text = allPiDevices(MainForm.CurDevInd).FlowAlarmReading
                                         FlowAlarmPanel.GetInstance.lblAlarmStatus.Enabled = True
@@ -53,53 +53,53 @@ Partial Public Class ComPorts
 
                                 End If
                                 Rest = Mid(Rest, CommaInd + 1)
-                                Ind = Ind + 1
-                                CommaInd = InStr(Rest, s)
+                                FieldCount = FieldCount + 1
+                                CommaInd = InStr(Rest, Delimiter)
                                 If CommaInd > 0 Then
-                                    Stime = Left$(Rest, CommaInd - 1)
+                                    Field = Left$(Rest, CommaInd - 1)
                                     ' Val reads the leading number and gives 0 for text with no
                                     ' number, so a malformed limit is stored as 0 rather than
                                     ' rejected.
-                                    allGiDevices(MainForm.CurDevInd).HighFlowAlarmLimit = Val(Stime)
-                                    If Not m_raw_design Then
+                                    allGiDevices(MainForm.CurDevInd).HighFlowAlarmLimit = Val(Field)
+                                    If Not PanelClosed Then
                                         FlowAlarmPanel.GetInstance.txtAlarmHFL.Text = allGiDevices(MainForm.CurDevInd).HighFlowAlarmLimit
                                         FlowAlarmPanel.GetInstance.lblHFU.Text = "%FS"
                                         FlowAlarmPanel.GetInstance.lblLFU.Text = "%FS"
                                     End If
                                     Rest = Mid(Rest, CommaInd + 1)
-                                    Ind = Ind + 1
-                                    CommaInd = InStr(Rest, s)
+                                    FieldCount = FieldCount + 1
+                                    CommaInd = InStr(Rest, Delimiter)
                                     If CommaInd > 0 Then
-                                        Stime = Left$(Rest, CommaInd - 1)
-                                        allGiDevices(MainForm.CurDevInd).LowFlowAlarmLimit = Val(Stime)
-                                        If Not m_raw_design Then
+                                        Field = Left$(Rest, CommaInd - 1)
+                                        allGiDevices(MainForm.CurDevInd).LowFlowAlarmLimit = Val(Field)
+                                        If Not PanelClosed Then
                                             FlowAlarmPanel.GetInstance.txtAlarmLFL.Text = allGiDevices(MainForm.CurDevInd).LowFlowAlarmLimit
                                         End If
                                         Rest = Mid(Rest, CommaInd + 1)
-                                        Ind = Ind + 1
-                                        CommaInd = InStr(Rest, s)
+                                        FieldCount = FieldCount + 1
+                                        CommaInd = InStr(Rest, Delimiter)
                                         If CommaInd > 0 Then
                                             If Len(Rest) > 0 Then
-                                                Stime = Left$(Rest, CommaInd - 1)
-                                                allGiDevices(MainForm.CurDevInd).FlowAlarmDelay = Stime
-                                                If Not m_raw_design Then
+                                                Field = Left$(Rest, CommaInd - 1)
+                                                allGiDevices(MainForm.CurDevInd).FlowAlarmDelay = Field
+                                                If Not PanelClosed Then
                                                     ' NumericUpDown.Value raises an exception when the
                                                     ' value lies outside the control's Minimum..Maximum
                                                     ' range, so the device delay must fit that range.
-                                                    FlowAlarmPanel.GetInstance.NumericUpDown1.Value = Val(Stime)
+                                                    FlowAlarmPanel.GetInstance.NumericUpDown1.Value = Val(Field)
                                                 End If
-                                                Ind = Ind + 1
+                                                FieldCount = FieldCount + 1
                                                 Rest = Mid(Rest, CommaInd + 1)
                                                 ' The last field has no trailing comma, so the whole
                                                 ' remainder is taken. For "5,1", after the delay,
                                                 ' Rest is "1".
                                                 If Len(Rest) > 0 Then
-                                                    Stime = Rest
+                                                    Field = Rest
                                                     ' The latch flag is stored whether or not the
                                                     ' panel is open.
-                                                    allGiDevices(MainForm.CurDevInd).FlowAlarmLatch = (Val(Stime) = 1)
-                                                    If Not m_raw_design Then FlowAlarmPanel.GetInstance.CheckBox3.Checked = allGiDevices(MainForm.CurDevInd).FlowAlarmLatch
-                                                    Ind = Ind + 1
+                                                    allGiDevices(MainForm.CurDevInd).FlowAlarmLatch = (Val(Field) = 1)
+                                                    If Not PanelClosed Then FlowAlarmPanel.GetInstance.CheckBox3.Checked = allGiDevices(MainForm.CurDevInd).FlowAlarmLatch
+                                                    FieldCount = FieldCount + 1
                                                 Else
                                                     Console.WriteLine("Argument#6 is missing")
                                                     Return ReturnValue
@@ -133,19 +133,19 @@ Partial Public Class ComPorts
                         Console.WriteLine("Delimiter ':' is missing")
                         Return ReturnValue
                     End If
-                    ' Ind is incremented once per parsed comma-terminated field, and ReturnValue
+                    ' FieldCount is incremented once per parsed comma-terminated field, and ReturnValue
                     ' becomes True only when it equals ExpectedNum.
-                    If Ind = ExpectedNum Then ReturnValue = True
+                    If FieldCount = ExpectedNum Then ReturnValue = True
 
                 End If
 
             Case "l" 'Latch mode enable/Disable
                 If myCommandInfo.NumOfArg = 2 Then
                     ExpectedNum = 1
-                    CommaInd = InStr(Reply, s)
+                    CommaInd = InStr(Reply, Delimiter)
                     If CommaInd > 0 Then
-                        Stime = Left$(Reply, CommaInd - 1)
-                        If Stime = "AL" Then
+                        Field = Left$(Reply, CommaInd - 1)
+                        If Field = "AL" Then
                             Rest = Mid(Reply, CommaInd + 1)
                             If Len(Rest) > 0 Then
                                 ' Only a value of exactly 1 sets the latch. Any other number, or
@@ -172,10 +172,10 @@ Partial Public Class ComPorts
             Case "a" 'Audible enable/Disable
                 If myCommandInfo.NumOfArg = 2 Then
                     ExpectedNum = 1
-                    CommaInd = InStr(Reply, s)
+                    CommaInd = InStr(Reply, Delimiter)
                     If CommaInd > 0 Then
-                        Stime = Left$(Reply, CommaInd - 1)
-                        If Stime = "AA" Then
+                        Field = Left$(Reply, CommaInd - 1)
+                        If Field = "AA" Then
                             Rest = Mid(Reply, CommaInd + 1)
                             If Len(Rest) > 0 Then
                                 ' The value is stored in FlowAlarmAudible whenever it is not
@@ -203,13 +203,13 @@ Partial Public Class ComPorts
             Case "E", "D"  'Enable/Disable flow alarms
                 If myCommandInfo.NumOfArg = 1 Then
                     ExpectedNum = 1
-                    CommaInd = InStr(Reply, s)
+                    CommaInd = InStr(Reply, Delimiter)
                     If CommaInd > 0 Then
-                        Stime = Left$(Reply, CommaInd - 1)
-                        If Stime = "A" Then
+                        Field = Left$(Reply, CommaInd - 1)
+                        If Field = "A" Then
                             Rest = Mid(Reply, CommaInd + 1)
                             If Len(Rest) > 0 Then
-                                If Not m_raw_design Then
+                                If Not PanelClosed Then
                                     If Rest = "D" Then
                                         FlowAlarmPanel.GetInstance.lblAlarmStatus.Text = "D"
                                         FlowAlarmPanel.GetInstance.lblAlarmStatus.BackColor = Color.WhiteSmoke
@@ -229,11 +229,11 @@ Partial Public Class ComPorts
                                     If MainForm.AllPI_Alm_Request Then
                                         allGiDevices(MainForm.AllPI_Alm_Index).FlowAlarmMode = Rest
                                         If Rest = "D" Then
-                                            MainForm.AlmOnOff(MainForm.AllPI_Alm_RawIndex).BackColor = Color.Red
-                                            MainForm.AlmOnOff(MainForm.AllPI_Alm_RawIndex).Text = "D"
+                                            MainForm.AlmOnOff(MainForm.AllPI_Alm_RowIndex).BackColor = Color.Red
+                                            MainForm.AlmOnOff(MainForm.AllPI_Alm_RowIndex).Text = "D"
                                         Else
-                                            MainForm.AlmOnOff(MainForm.AllPI_Alm_RawIndex).BackColor = Color.GreenYellow
-                                            MainForm.AlmOnOff(MainForm.AllPI_Alm_RawIndex).Text = "E"
+                                            MainForm.AlmOnOff(MainForm.AllPI_Alm_RowIndex).BackColor = Color.GreenYellow
+                                            MainForm.AlmOnOff(MainForm.AllPI_Alm_RowIndex).Text = "E"
                                         End If
                                         ' Clearing the flag makes a later "A:" reply in the same
                                         ' sweep leave this device's record and indicator
@@ -276,26 +276,26 @@ Partial Public Class ComPorts
             Case "c" 'Setup flow alarm conditions
                 If myCommandInfo.NumOfArg = 3 Then
                     ExpectedNum = 2
-                    CommaInd = InStr(Reply, s)
+                    CommaInd = InStr(Reply, Delimiter)
                     If CommaInd > 0 Then
-                        Stime = Left$(Reply, CommaInd - 1)
-                        If Stime = "AC" Then
+                        Field = Left$(Reply, CommaInd - 1)
+                        If Field = "AC" Then
                             Rest = Mid(Reply, CommaInd + 1)
-                            s = ","
-                            CommaInd = InStr(Rest, s)
+                            Delimiter = ","
+                            CommaInd = InStr(Rest, Delimiter)
                             If CommaInd > 0 Then
 
-                                Stime = Left$(Rest, CommaInd - 1)
-                                allGiDevices(MainForm.CurDevInd).HighFlowAlarmLimit = Val(Stime)
+                                Field = Left$(Rest, CommaInd - 1)
+                                allGiDevices(MainForm.CurDevInd).HighFlowAlarmLimit = Val(Field)
                                 ' Everything after the first comma is taken as the low limit. For
                                 ' "AC:90,10", the high limit is 90 and the low limit is 10. Val
                                 ' stops at a further comma, so "10,5" still gives 10.
-                                Stime = Mid(Rest, CommaInd + 1)
-                                Ind = Ind + 1
-                                If Len(Stime) > 0 Then
+                                Field = Mid(Rest, CommaInd + 1)
+                                FieldCount = FieldCount + 1
+                                If Len(Field) > 0 Then
 
-                                    allGiDevices(MainForm.CurDevInd).LowFlowAlarmLimit = Val(Stime)
-                                    Ind = Ind + 1
+                                    allGiDevices(MainForm.CurDevInd).LowFlowAlarmLimit = Val(Field)
+                                    FieldCount = FieldCount + 1
                                 Else
                                     Console.WriteLine("Argument#2 is missing")
                                     Return ReturnValue
@@ -314,7 +314,7 @@ Partial Public Class ComPorts
                         Console.WriteLine("Delimiter ':' is missing")
                         Return ReturnValue
                     End If
-                    If Ind = ExpectedNum Then ReturnValue = True
+                    If FieldCount = ExpectedNum Then ReturnValue = True
                 Else
                     Console.WriteLine("Wrong number of arguments")
                     Return ReturnValue
@@ -323,16 +323,16 @@ Partial Public Class ComPorts
             Case "r"  'Flow Alarm Reading
                 If myCommandInfo.NumOfArg = 1 Then
                     ExpectedNum = 1
-                    CommaInd = InStr(Reply, s)
+                    CommaInd = InStr(Reply, Delimiter)
                     If CommaInd > 0 Then
-                        Stime = Left$(Reply, CommaInd - 1)
-                        If Stime = "AR" Then
+                        Field = Left$(Reply, CommaInd - 1)
+                        If Field = "AR" Then
                             Rest = Mid(Reply, CommaInd + 1)
                             If Len(Rest) > 0 Then
                                 ' The reading is stored as raw text in the process record, not the
                                 ' general record.
                                 allPiDevices(MainForm.CurDevInd).FlowAlarmReading = Rest
-                                If Not m_raw_design Then
+                                If Not PanelClosed Then
                                     ' The display depends on FlowAlarmMode set by an earlier "s"
                                     ' or E/D reply. A disabled mode hides the reading even when
                                     ' the device reports an alarm.

@@ -10,21 +10,21 @@ Partial Public Class ComPorts
         Dim iInstance As Integer
         Dim sValue As String
         Dim NextDelimiter As Integer
-        Dim FoundError As Boolean
+        Dim PanelClosed As Boolean
         Dim Delimiter As String
         Dim SuccessfullyParsed As Boolean = False
 
 
         Delimiter = ":" ' a Colon
 
-        FoundError = False
+        PanelClosed = False
 
         ' When the panel is not open, fields are still parsed and counted and only the display is
         ' skipped. The return value therefore reflects the reply format alone.
         If NG_Panel.panelInstance Is Nothing Then
-            FoundError = True
+            PanelClosed = True
         Else
-            FoundError = False
+            PanelClosed = False
         End If
         ' For any argument letter not listed, no case runs, both counters stay zero, and the
         ' function returns True without looking at the reply.
@@ -52,7 +52,7 @@ Partial Public Class ComPorts
                             ' but the field is counted either way.
                             If myCommandInfo.NumOfArg = 1 Then
 
-                                If Not FoundError Then
+                                If Not PanelClosed Then
 
                                     ' Val returns 0 for text with no leading number, so such data
                                     ' also selects RadioButton1. "1" or "2x" selects RadioButton2.
@@ -104,7 +104,7 @@ Partial Public Class ComPorts
 
                             If myCommandInfo.NumOfArg = 1 Then
 
-                                If Not FoundError Then
+                                If Not PanelClosed Then
 
                                     NG_Panel.GetInstance().TextBox1.Text = sValue
 
@@ -147,7 +147,7 @@ Partial Public Class ComPorts
 
                             If myCommandInfo.NumOfArg = 1 Then
 
-                                If Not FoundError Then
+                                If Not PanelClosed Then
 
                                     NG_Panel.GetInstance().TextBox2.Text = sValue
 
@@ -204,7 +204,7 @@ Partial Public Class ComPorts
 
                             If myCommandInfo.NumOfArg = 1 Then
 
-                                If Not FoundError Then
+                                If Not PanelClosed Then
 
                                     NG_Panel.GetInstance().TextBox3.Text = sValue
 
@@ -221,7 +221,7 @@ Partial Public Class ComPorts
 
                                 If myCommandInfo.NumOfArg = 1 Then
 
-                                    If Not FoundError Then
+                                    If Not PanelClosed Then
 
                                         NG_Panel.GetInstance().TextBox4.Text = sValue
 
@@ -280,7 +280,7 @@ Partial Public Class ComPorts
 
                             If myCommandInfo.NumOfArg = 1 Then
 
-                                If Not FoundError Then
+                                If Not PanelClosed Then
 
                                     NG_Panel.GetInstance().TextBox5.Text = sValue
 
@@ -297,7 +297,7 @@ Partial Public Class ComPorts
 
                                 If myCommandInfo.NumOfArg = 1 Then
 
-                                    If Not FoundError Then
+                                    If Not PanelClosed Then
 
                                         NG_Panel.GetInstance().TextBox6.Text = sValue
 
@@ -346,19 +346,19 @@ Partial Public Class ComPorts
         Dim iInstance As Integer
         Dim sValue As String
         Dim NextDelimiter As Integer
-        Dim FoundError As Boolean
+        Dim PanelClosed As Boolean
         Dim Delimiter As String
         Dim SuccessfullyParsed As Boolean = False
 
 
         Delimiter = ":" ' a Colon
 
-        FoundError = False
+        PanelClosed = False
 
         If DT_Panel.panelInstance Is Nothing Then
-            FoundError = True
+            PanelClosed = True
         Else
-            FoundError = False
+            PanelClosed = False
         End If
         ' Only argument "r" is handled. Any other letter leaves both counters at zero and returns
         ' True.
@@ -390,7 +390,7 @@ Partial Public Class ComPorts
                             ' is length-checked.
                             sValue = Left$(RestOfMessage, NextDelimiter - 1)
 
-                            If Not FoundError Then
+                            If Not PanelClosed Then
 
                                 DT_Panel.GetInstance().txtDate.Text = sValue
 
@@ -405,7 +405,7 @@ Partial Public Class ComPorts
 
                             If Len(sValue) > 0 Then
 
-                                If Not FoundError Then
+                                If Not PanelClosed Then
 
                                     DT_Panel.GetInstance().txtTime.Text = sValue
 
@@ -456,7 +456,7 @@ Partial Public Class ComPorts
         Dim NextDelimiter As Integer
         Dim sValue, Data As String
 
-        Dim FoundError As Boolean
+        Dim PanelClosed As Boolean
         Dim Delimiter As String
         Dim SuccessfullyParsed As Boolean = False
 
@@ -464,11 +464,11 @@ Partial Public Class ComPorts
 
         Delimiter = ":"
 
-        FoundError = False
+        PanelClosed = False
         If AER_Panel.panelInstance Is Nothing Then
-            FoundError = True
+            PanelClosed = True
         Else
-            FoundError = False
+            PanelClosed = False
         End If
         iInstance = 1
 
@@ -511,12 +511,12 @@ Partial Public Class ComPorts
                             ' 1 << a stays positive for a up to 13, so a nonzero And result is
                             ' always greater than 0.
                             If temp_Bitval > 0 Then
-                                If Not FoundError Then
+                                If Not PanelClosed Then
                                     AER_Panel.GetInstance().Ulabels(a).Text = "X"
                                     AER_Panel.GetInstance().Ulabels(a).ForeColor = Color.Red
                                 End If
                             Else
-                                If Not FoundError Then
+                                If Not PanelClosed Then
                                     AER_Panel.GetInstance().Ulabels(a).Text = "O"
                                     AER_Panel.GetInstance().Ulabels(a).ForeColor = Color.Green
                                 End If
@@ -572,12 +572,12 @@ Partial Public Class ComPorts
                                 temp_Bitval = temp_Bitnum And Bitmask
 
                                 If temp_Bitval > 0 Then
-                                    If Not FoundError Then
+                                    If Not PanelClosed Then
                                         AER_Panel.GetInstance().Ulabels(a).Text = "X"
                                         AER_Panel.GetInstance().Ulabels(a).ForeColor = Color.Red
                                     End If
                                 Else
-                                    If Not FoundError Then
+                                    If Not PanelClosed Then
                                         AER_Panel.GetInstance().Ulabels(a).Text = "O"
                                         AER_Panel.GetInstance().Ulabels(a).ForeColor = Color.Green
                                     End If
@@ -625,7 +625,7 @@ Partial Public Class ComPorts
         Dim NextDelimiter As Integer
         Dim sValue, Data As String
 
-        Dim FoundError As Boolean
+        Dim PanelClosed As Boolean
         Dim Delimiter As String
         Dim SuccessfullyParsed As Boolean = False
 
@@ -633,11 +633,11 @@ Partial Public Class ComPorts
 
         Delimiter = ":"
 
-        FoundError = False
+        PanelClosed = False
         If AER_Panel.panelInstance Is Nothing Then
-            FoundError = True
+            PanelClosed = True
         Else
-            FoundError = False
+            PanelClosed = False
         End If
         iInstance = 1
 
@@ -668,7 +668,7 @@ Partial Public Class ComPorts
                     ' The checkboxes are written only when the command had no arguments. The field
                     ' is counted either way, so a well-formed reply still returns True.
                     If myCommandInfo.NumOfArg = 0 Then
-                        If Not FoundError Then
+                        If Not PanelClosed Then
                             ' Bits above 13 are dropped. For example, "3FFF" ticks all 14 boxes
                             ' and "2000" ticks only box 13.
                             For a = 0 To &HD
@@ -727,7 +727,7 @@ Partial Public Class ComPorts
         Dim NextDelimiter As Integer
         Dim sValue, Data As String
 
-        Dim FoundError As Boolean
+        Dim PanelClosed As Boolean
         Dim Delimiter As String
         Dim SuccessfullyParsed As Boolean = False
 
@@ -735,11 +735,11 @@ Partial Public Class ComPorts
 
         Delimiter = ":"
 
-        FoundError = False
+        PanelClosed = False
         If SEM_Panel.panelInstance Is Nothing Then
-            FoundError = True
+            PanelClosed = True
         Else
-            FoundError = False
+            PanelClosed = False
         End If
         iInstance = 1
 
@@ -769,7 +769,7 @@ Partial Public Class ComPorts
                     ' SEM_Panel checkboxes change only for a command with no arguments, while
                     ' success still depends only on the reply format.
                     If myCommandInfo.NumOfArg = 0 Then
-                        If Not FoundError Then
+                        If Not PanelClosed Then
                             For a = 0 To &HD
 
                                 temp_Bitnum = 1 << a

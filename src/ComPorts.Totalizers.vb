@@ -8,25 +8,26 @@ Partial Public Class ComPorts
         Dim MixedData As String
         Dim Delim As String
         Dim PosDelim As Integer
-        Dim Flag_as_S As Boolean
-        Dim a1 As Boolean
-        Dim a2 As Boolean
+        Dim AutoResetMode As Boolean
+        Dim Total1PanelClosed As Boolean
+        Dim Total2PanelClosed As Boolean
         Dim CountDirection As String
         Dim TotalMode As Integer
         Dim TotalIndex As Integer
 
         Process_T_Message = False
         Delim = ":"
-        a1 = False
-        a2 = False
-        ' Panel state is sampled once, on entry. a1 or a2 is True when that panel had no instance.
+        Total1PanelClosed = False
+        Total2PanelClosed = False
+        ' Panel state is sampled once, on entry. Total1PanelClosed or Total2PanelClosed is True when
+        ' that panel had no instance.
         ' In that case every panel update below is skipped for it, and only the device records are
         ' written.
         If Total1Panel.panelInstance Is Nothing Then
-            a1 = True
+            Total1PanelClosed = True
         End If
         If Total2Panel.panelInstance Is Nothing Then
-            a2 = True
+            Total2PanelClosed = True
         End If
 
         ' Val turns a non-numeric argument into 0, which lands in Case Else. CInt then rounds, so
@@ -59,7 +60,7 @@ Partial Public Class ComPorts
                                         trimmed = Left(MixedData, PosDelim - 1)  'Totalizer mode
                                         If TotalizerNum = 1 Then
                                             allGiDevices(MainForm.CurDevInd).Total1Mode = trimmed
-                                            If a1 = False Then
+                                            If Total1PanelClosed = False Then
                                                 ' Any mode other than "E" unchecks the button,
                                                 ' including an empty field.
                                                 If trimmed = "E" Then
@@ -71,7 +72,7 @@ Partial Public Class ComPorts
 
                                         Else
                                             allGiDevices(MainForm.CurDevInd).Total2Mode = trimmed
-                                            If a2 = False Then
+                                            If Total2PanelClosed = False Then
                                                 If trimmed = "E" Then
                                                     Total2Panel.GetInstance.RadioButton1.Checked = True
                                                 Else
@@ -95,12 +96,12 @@ Partial Public Class ComPorts
                                             End If
                                             If TotalizerNum = 1 Then
                                                 allGiDevices(MainForm.CurDevInd).Total1PV = trimmed
-                                                If a1 = False Then
+                                                If Total1PanelClosed = False Then
                                                     Total1Panel.GetInstance.cmbFlowAlarmPV.SelectedItem = CountDirection
                                                 End If
                                             Else
                                                 allGiDevices(MainForm.CurDevInd).Total2PV = trimmed
-                                                If a2 = False Then
+                                                If Total2PanelClosed = False Then
                                                     Total2Panel.GetInstance.cmbFlowAlarmPV.SelectedItem = CountDirection
                                                 End If
                                                 ' Only the totalizer 2 branch ends a sync. It runs
@@ -151,13 +152,13 @@ Partial Public Class ComPorts
                                                     ' shows CStr of that number. So "018.50" is shown as
                                                     ' "18.5".
                                                     allGiDevices(MainForm.CurDevInd).StartTotal1atFlow = Val(trimmed)
-                                                    If a1 = False Then
+                                                    If Total1PanelClosed = False Then
                                                         Total1Panel.GetInstance.txtAlarmHFL.Text = CStr(allGiDevices(MainForm.CurDevInd).StartTotal1atFlow)
 
                                                     End If
                                                 Else
                                                     allGiDevices(MainForm.CurDevInd).StartTotal2atFlow = Val(trimmed)
-                                                    If a2 = False Then
+                                                    If Total2PanelClosed = False Then
                                                         Total2Panel.GetInstance.txtAlarmHFL.Text = CStr(allGiDevices(MainForm.CurDevInd).StartTotal2atFlow)
 
                                                     End If
@@ -180,7 +181,7 @@ Partial Public Class ComPorts
                                                     Delim = "/"
                                                     If TotalizerNum = 1 Then
                                                         allGiDevices(MainForm.CurDevInd).Total1VolLimit = Val(trimmed)
-                                                        If a1 = False Then
+                                                        If Total1PanelClosed = False Then
                                                             ' Unlike start flow, the volume-limit box shows the
                                                             ' raw field text, while the record keeps Val of it.
                                                             ' For "0100", the box shows "0100" and the record
@@ -201,7 +202,7 @@ Partial Public Class ComPorts
                                                         End If
                                                     Else
                                                         allGiDevices(MainForm.CurDevInd).Total2VolLimit = Val(trimmed)
-                                                        If a2 = False Then
+                                                        If Total2PanelClosed = False Then
                                                             Total2Panel.GetInstance.txtAlarmLFL.Text = trimmed
                                                             MixedData = allGiDevices(MainForm.CurDevInd).VolFlowUnits
                                                             PosDelim = InStr(MixedData, Delim)
@@ -237,13 +238,13 @@ Partial Public Class ComPorts
                                                                 ' zeros such as "030" survive.
                                                                 allGiDevices(MainForm.CurDevInd).Total1PODelay = trimmed
 
-                                                                If a1 = False Then
+                                                                If Total1PanelClosed = False Then
                                                                     Total1Panel.GetInstance.txtPODelay.Text = trimmed
 
                                                                 End If
                                                             Else
                                                                 allGiDevices(MainForm.CurDevInd).Total2PODelay = trimmed
-                                                                If a2 = False Then
+                                                                If Total2PanelClosed = False Then
                                                                     Total2Panel.GetInstance.txtPODelay.Text = trimmed
 
                                                                 End If
@@ -258,20 +259,20 @@ Partial Public Class ComPorts
                                                                 ' Zero or non-numeric text means auto-reset off. Any
                                                                 ' non-zero number turns it on.
                                                                 If Val(trimmed) = 0.0 Then
-                                                                    Flag_as_S = False
+                                                                    AutoResetMode = False
                                                                 Else
-                                                                    Flag_as_S = True
+                                                                    AutoResetMode = True
                                                                 End If
                                                                 If TotalizerNum = 1 Then
-                                                                    allGiDevices(MainForm.CurDevInd).Total1AutoResetMode = Flag_as_S
-                                                                    If a1 = False Then
-                                                                        Total1Panel.GetInstance.chbARMode.Checked = Flag_as_S
+                                                                    allGiDevices(MainForm.CurDevInd).Total1AutoResetMode = AutoResetMode
+                                                                    If Total1PanelClosed = False Then
+                                                                        Total1Panel.GetInstance.chbARMode.Checked = AutoResetMode
 
                                                                     End If
                                                                 Else
-                                                                    allGiDevices(MainForm.CurDevInd).Total2AutoResetMode = Flag_as_S
-                                                                    If a2 = False Then
-                                                                        Total2Panel.GetInstance.chbARMode.Checked = Flag_as_S
+                                                                    allGiDevices(MainForm.CurDevInd).Total2AutoResetMode = AutoResetMode
+                                                                    If Total2PanelClosed = False Then
+                                                                        Total2Panel.GetInstance.chbARMode.Checked = AutoResetMode
 
                                                                     End If
                                                                 End If
@@ -284,13 +285,13 @@ Partial Public Class ComPorts
                                                                     TotalIndex = TotalIndex + 1
                                                                     If TotalizerNum = 1 Then
                                                                         allGiDevices(MainForm.CurDevInd).Total1ARDelay = MixedData
-                                                                        If a1 = False Then
+                                                                        If Total1PanelClosed = False Then
                                                                             Total1Panel.GetInstance.txtARDelay.Text = MixedData
                                                                         End If
 
                                                                     Else
                                                                         allGiDevices(MainForm.CurDevInd).Total2ARDelay = MixedData
-                                                                        If a2 = False Then
+                                                                        If Total2PanelClosed = False Then
                                                                             Total2Panel.GetInstance.txtARDelay.Text = MixedData
                                                                         End If
 
@@ -360,7 +361,7 @@ Partial Public Class ComPorts
                                             If MainForm.RunAllPIupdateActive Then
                                                 ' During the all-devices update, the reply belongs
                                                 ' to the device and table row held in
-                                                ' AllPI_TM1_Index and AllPI_TM1_RawIndex, not to
+                                                ' AllPI_TM1_Index and AllPI_TM1_RowIndex, not to
                                                 ' CurDevInd. If no request is pending, nothing is
                                                 ' stored at all. Clearing the flag afterwards keeps
                                                 ' a second reply from overwriting that row.
@@ -369,11 +370,11 @@ Partial Public Class ComPorts
                                                     ' Only "D" shows red. Every other value, including
                                                     ' unexpected text, is shown as an enabled "E".
                                                     If MixedData = "D" Then
-                                                        MainForm.Tot1OnOff(MainForm.AllPI_TM1_RawIndex).BackColor = Color.Red
-                                                        MainForm.Tot1OnOff(MainForm.AllPI_TM1_RawIndex).Text = "D"
+                                                        MainForm.Tot1OnOff(MainForm.AllPI_TM1_RowIndex).BackColor = Color.Red
+                                                        MainForm.Tot1OnOff(MainForm.AllPI_TM1_RowIndex).Text = "D"
                                                     Else
-                                                        MainForm.Tot1OnOff(MainForm.AllPI_TM1_RawIndex).BackColor = Color.GreenYellow
-                                                        MainForm.Tot1OnOff(MainForm.AllPI_TM1_RawIndex).Text = "E"
+                                                        MainForm.Tot1OnOff(MainForm.AllPI_TM1_RowIndex).BackColor = Color.GreenYellow
+                                                        MainForm.Tot1OnOff(MainForm.AllPI_TM1_RowIndex).Text = "E"
                                                     End If
                                                     MainForm.AllPI_TM1_Request = False
                                                 End If
@@ -404,11 +405,11 @@ Partial Public Class ComPorts
                                                 If MainForm.AllPI_TM2_Request Then
                                                     allGiDevices(MainForm.AllPI_TM2_Index).Total2Mode = MixedData
                                                     If MixedData = "D" Then
-                                                        MainForm.Tot2OnOff(MainForm.AllPI_TM2_RawIndex).BackColor = Color.Red
-                                                        MainForm.Tot2OnOff(MainForm.AllPI_TM2_RawIndex).Text = "D"
+                                                        MainForm.Tot2OnOff(MainForm.AllPI_TM2_RowIndex).BackColor = Color.Red
+                                                        MainForm.Tot2OnOff(MainForm.AllPI_TM2_RowIndex).Text = "D"
                                                     Else
-                                                        MainForm.Tot2OnOff(MainForm.AllPI_TM2_RawIndex).BackColor = Color.GreenYellow
-                                                        MainForm.Tot2OnOff(MainForm.AllPI_TM2_RawIndex).Text = "E"
+                                                        MainForm.Tot2OnOff(MainForm.AllPI_TM2_RowIndex).BackColor = Color.GreenYellow
+                                                        MainForm.Tot2OnOff(MainForm.AllPI_TM2_RowIndex).Text = "E"
                                                     End If
                                                     MainForm.AllPI_TM2_Request = False
                                                 End If
@@ -557,12 +558,12 @@ Partial Public Class ComPorts
                                             ' are kept and shown as the raw reply text, sign
                                             ' included, for example "+22.3456".
                                             allPiDevices(MainForm.CurDevInd).Total1Reading = MixedData
-                                            If a1 = False Then
+                                            If Total1PanelClosed = False Then
                                                 Total1Panel.GetInstance.lblToalReading.Text = MixedData
                                             End If
                                         Else
                                             allPiDevices(MainForm.CurDevInd).Total2Reading = MixedData
-                                            If a2 = False Then
+                                            If Total2PanelClosed = False Then
                                                 Total2Panel.GetInstance.lblToalReading.Text = MixedData
                                             End If
                                         End If
@@ -632,14 +633,14 @@ Partial Public Class ComPorts
                                         ' Same rule as in the full "s" reply: zero or non-numeric
                                         ' text stores False.
                                         If Val(MixedData) = 0.0 Then
-                                            Flag_as_S = False
+                                            AutoResetMode = False
                                         Else
-                                            Flag_as_S = True
+                                            AutoResetMode = True
                                         End If
                                         If TotalizerNum = 1 Then
-                                            allGiDevices(MainForm.CurDevInd).Total1AutoResetMode = Flag_as_S
+                                            allGiDevices(MainForm.CurDevInd).Total1AutoResetMode = AutoResetMode
                                         Else
-                                            allGiDevices(MainForm.CurDevInd).Total2AutoResetMode = Flag_as_S
+                                            allGiDevices(MainForm.CurDevInd).Total2AutoResetMode = AutoResetMode
                                         End If
                                     Else
                                         Console.WriteLine("Data Field #1 is missing")
@@ -704,12 +705,12 @@ Partial Public Class ComPorts
                             If Reply = "T1Z" Or Reply = "T2Z" Then
                                 If TotalizerNum = 1 Then
                                     allPiDevices(MainForm.CurDevInd).Total1Reading = "0.0"
-                                    If a1 = False Then
+                                    If Total1PanelClosed = False Then
                                         Total1Panel.GetInstance.lblToalReading.Text = "0.0"
                                     End If
                                 Else
                                     allPiDevices(MainForm.CurDevInd).Total2Reading = "0.0"
-                                    If a2 = False Then
+                                    If Total2PanelClosed = False Then
                                         Total2Panel.GetInstance.lblToalReading.Text = "0.0"
                                     End If
                                 End If
@@ -763,12 +764,12 @@ Partial Public Class ComPorts
                             ' flag set; no timer is started here.
                             If Reply = "T1B" Or Reply = "T2B" Then
                                 If TotalizerNum = 1 Then
-                                    If a1 = False Then
+                                    If Total1PanelClosed = False Then
                                         Total1Panel.GetInstance.RestoreCompleted = True
                                         Total1Panel.GetInstance.Timer1.Start()
                                     End If
                                 Else
-                                    If a2 = False Then
+                                    If Total2PanelClosed = False Then
                                         Total2Panel.GetInstance.RestoreCompleted = True
                                     End If
                                 End If

@@ -356,11 +356,11 @@ Partial Public Class ComPorts
                         sAdr = Mid(TxCommand, iStart + 1, 2)
                         If (sAdr <> "00") Then
                             ReadyToTransmit = False
-                            If (TxQueueTailIndex > 0) Then RecupTxQueue()
+                            If (TxQueueTailIndex > 0) Then ShiftTxQueue()
                         End If
                     Else
                         ReadyToTransmit = False
-                        If (TxQueueTailIndex > 0) Then RecupTxQueue()
+                        If (TxQueueTailIndex > 0) Then ShiftTxQueue()
                     End If
 
                     ' InStr is 1-based, so Left(iEOC - 1) keeps the text before the CR. Example:
@@ -530,7 +530,7 @@ Partial Public Class ComPorts
         End If
     End Function
 
-    Friend Sub RecupTxQueue()
+    Friend Sub ShiftTxQueue()
         Dim i As Integer
         ' Shifts entries 1..19 down one place. Slot 19 keeps its old text, but the lowered tail
         ' index keeps it out of use.

@@ -10,7 +10,7 @@ Partial Public Class MainForm
     Friend AllPI_TM1_Value, AllPI_TM2_Value, AllPI_Alm_Value As String
     Public strAllPI_TM1_Address, strAllPI_TM2_Address, strAllPI_Alm_Address As String
     Friend AllPI_TM1_Request, AllPI_TM2_Request, AllPI_Alm_Request As Boolean
-    Friend AllPI_TM1_RawIndex, AllPI_TM2_RawIndex, AllPI_Alm_RawIndex As Integer
+    Friend AllPI_TM1_RowIndex, AllPI_TM2_RowIndex, AllPI_Alm_RowIndex As Integer
     Friend MixtureActive As Boolean
 
     Private Delegate Sub AccessFormMarshalDelegate(action As String, textToAdd As String, textColor As Color)
@@ -251,7 +251,7 @@ Partial Public Class MainForm
         End If
     End Sub
     Private Sub Tot1_OnOff_All_Click(sender As Object, e As EventArgs)
-        Dim DevI, rawIndex As Integer
+        Dim DevI, rowIndex As Integer
         Dim currCtrl As Control = FindFocussedControl(Me)
         ' The button is identified by the focused control's tab index rather than by sender. Tab
         ' indexes below 50 do nothing.
@@ -259,15 +259,15 @@ Partial Public Class MainForm
             ' Row controls take tab indexes 51, 52 and 53 plus 4 per row, so subtracting 51 and
             ' dividing by 4 gives the row. For example, tab index 59 gives (59 - 51) / 4 = 2,
             ' which is row 2. CInt rounds to the nearest whole number, halves to even.
-            rawIndex = CInt((currCtrl.TabIndex - 51) / 4)
+            rowIndex = CInt((currCtrl.TabIndex - 51) / 4)
             ' The row number is not the device index. AllPIDevIndexes maps the row back to the
             ' device's index in allGiDevices.
-            DevI = AllPIDevIndexes(rawIndex)
+            DevI = AllPIDevIndexes(rowIndex)
             Me.AllPI_TM1_Index = DevI
-            Me.AllPI_TM1_RawIndex = rawIndex
-            Me.strAllPI_TM1_Address = ComPorts.allGiDevices(DevI).RS845Address
+            Me.AllPI_TM1_RowIndex = rowIndex
+            Me.strAllPI_TM1_Address = ComPorts.allGiDevices(DevI).RS485Address
             ' The target mode is the opposite of the mode the button shows, "D" or "E".
-            If Me.Tot1OnOff(rawIndex).Text = "D" Then
+            If Me.Tot1OnOff(rowIndex).Text = "D" Then
                 Me.AllPI_TM1_Value = "E"
             Else
                 Me.AllPI_TM1_Value = "D"
@@ -279,17 +279,17 @@ Partial Public Class MainForm
         End If
     End Sub
     Private Sub Tot2_OnOff_All_Click(sender As Object, e As EventArgs)
-        Dim DevI, rawIndex As Integer
+        Dim DevI, rowIndex As Integer
         Dim currCtrl As Control = FindFocussedControl(Me)
         If currCtrl.TabIndex >= 50 Then
             ' Totalizer#2 buttons sit one tab slot after totalizer#1, so the offset is 52. For
             ' example, tab index 56 gives (56 - 52) / 4 = 1, which is row 1.
-            rawIndex = CInt((currCtrl.TabIndex - 52) / 4)
-            DevI = AllPIDevIndexes(rawIndex)
+            rowIndex = CInt((currCtrl.TabIndex - 52) / 4)
+            DevI = AllPIDevIndexes(rowIndex)
             Me.AllPI_TM2_Index = DevI
-            Me.AllPI_TM2_RawIndex = rawIndex
-            Me.strAllPI_TM2_Address = ComPorts.allGiDevices(DevI).RS845Address
-            If Me.Tot2OnOff(rawIndex).Text = "D" Then
+            Me.AllPI_TM2_RowIndex = rowIndex
+            Me.strAllPI_TM2_Address = ComPorts.allGiDevices(DevI).RS485Address
+            If Me.Tot2OnOff(rowIndex).Text = "D" Then
                 Me.AllPI_TM2_Value = "E"
             Else
                 Me.AllPI_TM2_Value = "D"
@@ -299,17 +299,17 @@ Partial Public Class MainForm
         End If
     End Sub
     Private Sub Alm_OnOff_All_Click(sender As Object, e As EventArgs)
-        Dim DevI, rawIndex As Integer
+        Dim DevI, rowIndex As Integer
         Dim currCtrl As Control = FindFocussedControl(Me)
         If currCtrl.TabIndex >= 50 Then
             ' Alarm buttons sit two tab slots after totalizer#1, so the offset is 53. For example,
             ' tab index 57 gives (57 - 53) / 4 = 1, which is row 1.
-            rawIndex = CInt((currCtrl.TabIndex - 53) / 4)
-            DevI = AllPIDevIndexes(rawIndex)
+            rowIndex = CInt((currCtrl.TabIndex - 53) / 4)
+            DevI = AllPIDevIndexes(rowIndex)
             Me.AllPI_Alm_Index = DevI
-            Me.AllPI_Alm_RawIndex = rawIndex
-            Me.strAllPI_Alm_Address = ComPorts.allGiDevices(DevI).RS845Address
-            If Me.AlmOnOff(rawIndex).Text = "D" Then
+            Me.AllPI_Alm_RowIndex = rowIndex
+            Me.strAllPI_Alm_Address = ComPorts.allGiDevices(DevI).RS485Address
+            If Me.AlmOnOff(rowIndex).Text = "D" Then
                 Me.AllPI_Alm_Value = "E"
             Else
                 Me.AllPI_Alm_Value = "D"

@@ -49,7 +49,7 @@ Partial Public Class MainForm
         myDeviceName = New String(63) {}
         For i As Integer = 0 To 63
             AllPIDevIndexes(i) = -1
-            ComPorts.allGiDevices(i).RS845Address = Format(i + 1, "00")
+            ComPorts.allGiDevices(i).RS485Address = Format(i + 1, "00")
             cmbDevNum.Items.Add(CStr(i + 1))
         Next
         cmbDevNum.SelectedIndex = 0
@@ -197,7 +197,7 @@ Partial Public Class MainForm
     Private Sub ReadCurrentToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReadCurrentToolStripMenuItem.Click
         StopReading()
         CurDevInd = CInt(cmbDevNum.Text) - 1
-        strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS845Address
+        strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS485Address
         TotalPIDev = 1
         InitializeTableLayoutCurrent()
         btnPILogControl.Visible = False
@@ -269,7 +269,7 @@ Partial Public Class MainForm
         ProgressBar1.Value = CurDevIndexTmp
         If CurDevIndexTmp <= 63 And Not RS232 Then
             CurDevInd = CurDevIndexTmp
-            strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS845Address
+            strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS485Address
             For Each command As String In SyncCommands
                 ComPorts.SendComandToTxQueue(command)
             Next
@@ -305,7 +305,7 @@ Partial Public Class MainForm
         btnPILogControl.Visible = True
         AllDev = 0
         CurDevInd = AllPIDevIndexes(0)
-        strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS845Address
+        strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS485Address
         AllDevSynchronized = True
         RunAllPIupdateActive = True
         tmrAllPIRead.Start()
@@ -336,7 +336,7 @@ Partial Public Class MainForm
     Private Sub NextAllPIDevice()
         If AllDev < TotalPIDev - 1 Then AllDev += 1 Else AllDev = 0
         CurDevInd = AllPIDevIndexes(AllDev)
-        strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS845Address
+        strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS485Address
         tmrAllPIRead.Start()
     End Sub
 

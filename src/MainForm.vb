@@ -300,7 +300,7 @@ Partial Class MainForm
                     ' When the box is empty, Enter records no request and the key is passed on.
                     If Len(SetPoint(rowIndex).Text.ToString()) > 0 Then
                         AllPI_SP_Index = devIndex
-                        strAllPI_SP_Address = ComPorts.allGiDevices(devIndex).RS845Address
+                        strAllPI_SP_Address = ComPorts.allGiDevices(devIndex).RS485Address
                         ' Val reads only the leading number, so "12.5.3" is sent as 12.5.
                         AllPI_SP_Value = CStr(Val(SetPoint(rowIndex).Text))
                         AllPISPRequest = True
@@ -327,7 +327,7 @@ Partial Class MainForm
                     ' The stored set point is updated before the "s," command is built from it, so
                     ' the command carries the new value.
                     ComPorts.allPiDevices(CurDevInd).SetPoint = CStr(Val(SetPoint(0).Text))
-                    strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS845Address
+                    strCurrentAddress = ComPorts.allGiDevices(CurDevInd).RS485Address
                     ComPorts.SendComandToTxQueue("s," & ComPorts.allPiDevices(CurDevInd).SetPoint)
                     Exit Sub
                 End If
