@@ -211,7 +211,6 @@ Partial Public Class ComPorts
 
         Process_PI_Message = False
         Delimiter = ","
-        Dim CalibrationPanelModeOn As Boolean = CopyFilePanel.panelInstance Is Nothing
 
         index = InStr(Reply, Delimiter)
         If index > 0 Then
@@ -463,11 +462,11 @@ Partial Public Class ComPorts
                         If Len(dataField) > 0 Then  'SetPointNumber
                             ' Val gives 0 for text that is not a number. A set-point number of
                             ' zero stores nothing here, yet the reply is still counted below.
-                            If CInt(CStr(Val(dataField))) > 0 Then
+                            If CInt(Val(dataField)) > 0 Then
                                 ' Set-point numbers are one-based in the reply and zero-based in
                                 ' PSPsetPoint, PSPtime and the panel's SPText and TimeText, so
                                 ' "03" goes to index 2.
-                                Dim SP_Num As Integer = CInt(CStr(Val(dataField))) - 1
+                                Dim SP_Num As Integer = CInt(Val(dataField)) - 1
                                 dataField = Mid(Reply, indx + 1)
                                 strDelimiter = ","
                                 indx = InStr(dataField, strDelimiter)
@@ -653,11 +652,8 @@ Partial Public Class ComPorts
     Friend Function Process_F_Message(ByVal Reply As String) As Boolean
         Dim FieldCount As Integer
         Dim messageOk As Boolean
-        Dim CalibrationPanelModeOn As Boolean
 
         messageOk = False
-        CalibrationPanelModeOn = False
-        CalibrationPanelModeOn = CalibrationPanel.panelInstance Is Nothing
         Dim ArgNumExpect As Integer = 1
         ' The whole reply is the volumetric flow; an empty reply is rejected before anything is
         ' stored.

@@ -16,7 +16,7 @@ Partial Public Class ComPorts
     ''' </summary>
     Friend Function Process_SL_Message(ByVal Reply As String) As Boolean
         Dim ResultOK As Boolean = False
-        Dim i, j As Integer
+        Dim i As Integer
         Dim Temp_Str As String
         Dim delimpos, intMask As Integer
         Dim SEL_PanelClosed, SEM_PanelClosed As Boolean
@@ -24,8 +24,6 @@ Partial Public Class ComPorts
         Dim payload As String
         Dim ExpectedNumOfMsgParts As Integer
 
-        SEL_PanelClosed = False
-        SEM_PanelClosed = False
         ' Each flag is True when no panel instance exists. The "Not SEL_PanelClosed" and "Not
         ' SEM_PanelClosed" guards below therefore run the panel writes only while a panel is open.
         SEL_PanelClosed = (SEL_Panel.panelInstance Is Nothing)
@@ -90,7 +88,7 @@ Partial Public Class ComPorts
                 End If
             Case "m"
                 ExpectedNumOfMsgParts = 1
-                If Me.myCommandInfo.NumOfArg = 1 Then
+                If myCommandInfo.NumOfArg = 1 Then
                     delimpos = InStr(Reply, delimit)
                     If delimpos > 0 Then        'deliminating symbol exists in Reply
                         Temp_Str = Microsoft.VisualBasic.Left(Reply, delimpos - 1)
@@ -107,8 +105,8 @@ Partial Public Class ComPorts
                                     Dim m As Byte
                                     ' Only bits 0 to 15 are shown. Higher mask bits are ignored.
                                     For m = 0 To 15
-                                        Dim bitmaskVal As Integer = CInt(1 << m)
-                                        Dim andval As Integer = CInt(bitmaskVal And intMask)
+                                        Dim bitmaskVal As Integer = 1 << m
+                                        Dim andval As Integer = bitmaskVal And intMask
                                         If andval > 0 Then
                                             SEM_Panel.GetInstance.chkMask(m).Checked = True
                                         Else
@@ -145,8 +143,8 @@ Partial Public Class ComPorts
                                 If Not SEL_PanelClosed Then
                                     Dim m As Byte
                                     For m = 0 To 15
-                                        Dim bitmaskVal As Integer = CInt(1 << m)
-                                        Dim andval As Integer = CInt(bitmaskVal And intMask)
+                                        Dim bitmaskVal As Integer = 1 << m
+                                        Dim andval As Integer = bitmaskVal And intMask
                                     Next
                                 End If
                                 i += 1
@@ -169,11 +167,11 @@ Partial Public Class ComPorts
             Case "r"
                 ' The log entry index comes from the second command argument.
                 ExpectedNumOfMsgParts = 3
-                If Me.myCommandInfo.NumOfArg = 2 Then
+                If myCommandInfo.NumOfArg = 2 Then
                     Dim EIndex As Integer
                     ' Val reads only the leading number, so a non-numeric argument gives 0. The
                     ' result must lie within allELRecords.
-                    EIndex = Val(Me.myCommandInfo.Arguments(1))
+                    EIndex = Val(myCommandInfo.Arguments(1))
 
                     delimit = "EMPTY"
                     ' Any reply containing "EMPTY" anywhere is treated as an empty slot. All
@@ -320,7 +318,7 @@ Partial Public Class ComPorts
                                 allGiDevices(MainForm.CurDevInd).SEL_LM = payload
                                 ' The mode is stored regardless. The panel is synced only for a
                                 ' single-argument command.
-                                If Me.myCommandInfo.NumOfArg = 1 Then
+                                If myCommandInfo.NumOfArg = 1 Then
                                     If Not SEL_PanelClosed Then
                                         If payload = "E" Then
                                             SEL_Panel.GetInstance.RadioButton1.Checked = True
@@ -374,7 +372,6 @@ exit_SL_Msges:
         Dim payload As String
         Dim ExpectedNumOfMsgParts As Integer
 
-        PanelClosed = False
         ' True when no LCD_Panel instance exists. The panel writes below run only while one is
         ' open.
         PanelClosed = (LCD_Panel.panelInstance Is Nothing)
@@ -390,7 +387,7 @@ exit_SL_Msges:
                             ' The raw value is always stored. The panel follows only for a
                             ' single-argument command.
                             allGiDevices(MainForm.CurDevInd).LCD_SM = payload
-                            If Me.myCommandInfo.NumOfArg = 1 Then
+                            If myCommandInfo.NumOfArg = 1 Then
                                 If Not PanelClosed Then
                                     ' "S" selects item 0. Any other non-empty value selects item
                                     ' 1.
@@ -428,7 +425,7 @@ exit_SL_Msges:
                             ' and a non-numeric value gives 0.
                             allGiDevices(MainForm.CurDevInd).LCD_ScreenTime = payload
 
-                            If Me.myCommandInfo.NumOfArg = 1 Then
+                            If myCommandInfo.NumOfArg = 1 Then
 
                                 If Not PanelClosed Then
                                     ' A value outside the control's Minimum to Maximum range makes
@@ -463,7 +460,7 @@ exit_SL_Msges:
                             ' case.
                             allGiDevices(MainForm.CurDevInd).LCD_Contrast = payload
 
-                            If Me.myCommandInfo.NumOfArg = 1 Then
+                            If myCommandInfo.NumOfArg = 1 Then
 
                                 If Not PanelClosed Then
                                     LCD_Panel.GetInstance.NumLCDContrast.Value = CInt(Val(payload))
@@ -496,7 +493,7 @@ exit_SL_Msges:
                             ' case.
                             allGiDevices(MainForm.CurDevInd).LCD_BackLight = payload
 
-                            If Me.myCommandInfo.NumOfArg = 1 Then
+                            If myCommandInfo.NumOfArg = 1 Then
 
                                 If Not PanelClosed Then
                                     LCD_Panel.GetInstance.NumLCD_BL.Value = CInt(Val(payload))
@@ -531,13 +528,13 @@ exit_SL_Msges:
 
                             If Not PanelClosed Then
                                 Temp_Str = "&H" & payload
-                                If Me.myCommandInfo.NumOfArg = 1 Then
+                                If myCommandInfo.NumOfArg = 1 Then
                                     intMask = CInt(Temp_Str)
                                     ' Only bits 0 to 3 are shown. "LS:A" gives 10, which checks
                                     ' boxes 1 and 3.
                                     For j = 0 To 3
-                                        Dim bitmaskVal As Integer = CInt(1 << j)
-                                        Dim andval As Integer = CInt(bitmaskVal And intMask)
+                                        Dim bitmaskVal As Integer = 1 << j
+                                        Dim andval As Integer = bitmaskVal And intMask
                                         If andval > 0 Then
                                             LCD_Panel.GetInstance.chkMask(j).Checked = True
                                         Else

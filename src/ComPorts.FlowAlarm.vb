@@ -15,7 +15,6 @@ Partial Public Class ComPorts
         ' Every reply first splits its header from its values at ":". The "s" and "c" branches
         ' then reuse Delimiter as "," to split the value list.
         Delimiter = ":" 'One Parameter reply delimited with ":" e.g.    @1008A,r:1234
-        PanelClosed = False
         PanelClosed = (FlowAlarmPanel.panelInstance Is Nothing)
 
         ' A command letter with no matching Case, or a NumOfArg that differs from its branch's

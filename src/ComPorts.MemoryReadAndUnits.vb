@@ -32,7 +32,7 @@ Partial Public Class ComPorts
             My.Forms.CF_Export.myIndex(AddrIndex) = myCommandInfo.Arguments(0)
             My.Forms.CF_Export.myValue(AddrIndex) = Reply
             ' A reply to address 163 is what starts Timer2.
-            If (CType(myCommandInfo.Arguments(0), Integer) = 163) Then
+            If (AddrIndex = 163) Then
                 My.Forms.CF_Export.Timer2.Enabled = True
                 My.Forms.CF_Export.Timer2.Start()
             End If

@@ -17,8 +17,6 @@ Partial Public Class ComPorts
 
         Delimiter = ":" ' a Colon
 
-        PanelClosed = False
-
         ' When the panel is not open, fields are still parsed and counted and only the display is
         ' skipped. The return value therefore reflects the reply format alone.
         If NG_Panel.panelInstance Is Nothing Then
@@ -353,8 +351,6 @@ Partial Public Class ComPorts
 
         Delimiter = ":" ' a Colon
 
-        PanelClosed = False
-
         If DT_Panel.panelInstance Is Nothing Then
             PanelClosed = True
         Else
@@ -464,7 +460,6 @@ Partial Public Class ComPorts
 
         Delimiter = ":"
 
-        PanelClosed = False
         If AER_Panel.panelInstance Is Nothing Then
             PanelClosed = True
         Else
@@ -633,7 +628,6 @@ Partial Public Class ComPorts
 
         Delimiter = ":"
 
-        PanelClosed = False
         If AER_Panel.panelInstance Is Nothing Then
             PanelClosed = True
         Else
@@ -735,7 +729,6 @@ Partial Public Class ComPorts
 
         Delimiter = ":"
 
-        PanelClosed = False
         If SEM_Panel.panelInstance Is Nothing Then
             PanelClosed = True
         Else

@@ -20,10 +20,9 @@ Partial Public Class ComPorts
         Dim NotVisible As Boolean
         Delimiter = ":"
         Dim ExecuteSucceed As Boolean = False
-        NotVisible = False
         ' When the panel has no instance, the reply is still parsed and stored, but no panel
         ' control is written.
-        NotVisible = If(TempAlarmPanel.panelInstance Is Nothing, True, False)
+        NotVisible = (TempAlarmPanel.panelInstance Is Nothing)
         Dim FirstArgSubstring As String
         Dim ExpectedArgCount As Integer
         ' Arguments(0) is the subcommand letter of the command this reply answers. A letter that
@@ -316,10 +315,9 @@ Partial Public Class ComPorts
         Dim Delimiter As String
         Dim ExecuteSucceed As Boolean = False
         Delimiter = ":"
-        NotVisible = False
         ' When the panel has no instance, the reply is still parsed and stored, but no panel
         ' control is written.
-        NotVisible = If(PresAlarmPanel.panelInstance Is Nothing, True, False)
+        NotVisible = (PresAlarmPanel.panelInstance Is Nothing)
         Dim FirstArgSubstring As String
         Dim ExpectedArgCount As Integer
         ' Arguments(0) is the subcommand letter of the command this reply answers. A letter that

@@ -332,8 +332,6 @@ Partial Public Class ComPorts
     ' **********************************  WriteCompleted() Start. ********************************************
     Friend Sub WriteCompleted(ByVal ar As IAsyncResult)
         Dim ch As String = "!"
-        ' AsyncState holds the timestamp string passed from ProcessTxQueue, not a port name.
-        Dim comPortName As String = DirectCast(ar.AsyncState, String)
         Dim del As WriteToComPortDelegate = CType(CType(ar, System.Runtime.Remoting.Messaging.AsyncResult).AsyncDelegate, WriteToComPortDelegate)
         ' EndInvoke must be called once per BeginInvoke to get the result and any exception thrown
         ' by WriteToComPort.

@@ -158,7 +158,7 @@ Public Class EL_FromEE
                         Next
                         aStreamWriter.Close()
                     Finally
-                        If (aStreamWriter IsNot Nothing) Then CType(aStreamWriter, IDisposable).Dispose()
+                        If (aStreamWriter IsNot Nothing) Then aStreamWriter.Dispose()
                     End Try
 
                     myStream.Close()
