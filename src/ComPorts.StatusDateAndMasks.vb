@@ -7,7 +7,7 @@ Partial Public Class ComPorts
     ''' </summary>
     Friend Function Process_NG_Message(ByVal Reply As String) As Boolean
         Dim cntr As Integer
-        Dim iInstance As Integer
+        Dim ExpectedFields As Integer
         Dim sValue As String
         Dim NextDelimiter As Integer
         Dim PanelClosed As Boolean
@@ -30,7 +30,7 @@ Partial Public Class ComPorts
 
             Case "m" ' TIO Priming
 
-                iInstance = 1
+                ExpectedFields = 1
 
                 ' InStr is 1-based and returns 0 when the colon is absent. Only the first colon
                 ' splits, so the data part may contain more colons.
@@ -86,7 +86,7 @@ Partial Public Class ComPorts
 
             Case "d" ' TIO Pressure/Vacuum Supply Level
 
-                iInstance = 1
+                ExpectedFields = 1
 
                 NextDelimiter = InStr(Reply, Delimiter)
 
@@ -129,7 +129,7 @@ Partial Public Class ComPorts
 
             Case "g" ' Driver Board Generated Pressure/Vacuum
 
-                iInstance = 1
+                ExpectedFields = 1
 
                 NextDelimiter = InStr(Reply, Delimiter)
 
@@ -174,7 +174,7 @@ Partial Public Class ComPorts
 
                 ' Two fields are expected here: the text before the first comma and the text after
                 ' it.
-                iInstance = 2
+                ExpectedFields = 2
 
                 NextDelimiter = InStr(Reply, Delimiter)
 
@@ -254,7 +254,7 @@ Partial Public Class ComPorts
 
                 ' As with the revision reply, two comma-separated fields are expected after
                 ' "NGR:".
-                iInstance = 2
+                ExpectedFields = 2
 
                 NextDelimiter = InStr(Reply, Delimiter)
 
@@ -326,9 +326,9 @@ Partial Public Class ComPorts
                 End If
         End Select
 
-        ' Early exits have already returned False. Reaching here with cntr equal to iInstance
+        ' Early exits have already returned False. Reaching here with cntr equal to ExpectedFields
         ' means every expected field was present.
-        If cntr = iInstance Then
+        If cntr = ExpectedFields Then
             SuccessfullyParsed = True
         End If
 
@@ -341,7 +341,7 @@ Partial Public Class ComPorts
     ''' </summary>
     Friend Function Process_C_Message(ByVal Reply As String) As Boolean
         Dim cntr As Integer
-        Dim iInstance As Integer
+        Dim ExpectedFields As Integer
         Dim sValue As String
         Dim NextDelimiter As Integer
         Dim PanelClosed As Boolean
@@ -362,7 +362,7 @@ Partial Public Class ComPorts
 
             Case "r"
 
-                iInstance = 2
+                ExpectedFields = 2
 
                 NextDelimiter = InStr(Reply, Delimiter)
 
@@ -431,7 +431,7 @@ Partial Public Class ComPorts
                 End If
         End Select
 
-        If cntr = iInstance Then
+        If cntr = ExpectedFields Then
             SuccessfullyParsed = True
         End If
 
@@ -445,7 +445,7 @@ Partial Public Class ComPorts
     Friend Function Process_DE_Message(ByVal Reply As String) As Boolean
 
 
-        Dim cntr, iInstance As Integer
+        Dim cntr, ExpectedFields As Integer
         Dim temp_Bitnum As Integer
         Dim temp_Bitval As Integer
         Dim Bitmask As Integer
@@ -465,7 +465,7 @@ Partial Public Class ComPorts
         Else
             PanelClosed = False
         End If
-        iInstance = 1
+        ExpectedFields = 1
 
 
         ' With no arguments, or with argument "r", the reply is parsed the same way. Any other
@@ -600,7 +600,7 @@ Partial Public Class ComPorts
                 End If
             End If
         End If
-        If cntr = iInstance Then
+        If cntr = ExpectedFields Then
             SuccessfullyParsed = True
         End If
         Return SuccessfullyParsed
@@ -613,7 +613,7 @@ Partial Public Class ComPorts
     Friend Function Process_DM_Message(ByVal Reply As String) As Boolean
 
 
-        Dim cntr, iInstance As Integer
+        Dim cntr, ExpectedFields As Integer
         Dim temp_Bitnum As Integer
         Dim temp_Bitval As Integer
         Dim Bitmask As Integer
@@ -633,7 +633,7 @@ Partial Public Class ComPorts
         Else
             PanelClosed = False
         End If
-        iInstance = 1
+        ExpectedFields = 1
 
 
         NextDelimiter = InStr(Reply, Delimiter)
@@ -701,7 +701,7 @@ Partial Public Class ComPorts
             Return SuccessfullyParsed
         End If
 
-        If cntr = iInstance Then
+        If cntr = ExpectedFields Then
             SuccessfullyParsed = True
         End If
         Return SuccessfullyParsed
@@ -714,7 +714,7 @@ Partial Public Class ComPorts
     Friend Function Process_DL_Message(ByVal Reply As String) As Boolean
 
 
-        Dim cntr, iInstance As Integer
+        Dim cntr, ExpectedFields As Integer
         Dim temp_Bitnum As Integer
         Dim temp_Bitval As Integer
         Dim Bitmask As Integer
@@ -734,7 +734,7 @@ Partial Public Class ComPorts
         Else
             PanelClosed = False
         End If
-        iInstance = 1
+        ExpectedFields = 1
 
 
         NextDelimiter = InStr(Reply, Delimiter)
@@ -801,7 +801,7 @@ Partial Public Class ComPorts
 
         ' A single field is expected. Every failure path has already returned False, so this is
         ' reached with cntr equal to 1.
-        If cntr = iInstance Then
+        If cntr = ExpectedFields Then
             SuccessfullyParsed = True
         End If
         Return SuccessfullyParsed

@@ -12,8 +12,8 @@ Partial Public Class ComPorts
         Dim Total1PanelClosed As Boolean
         Dim Total2PanelClosed As Boolean
         Dim CountDirection As String
-        Dim TotalMode As Integer
-        Dim TotalIndex As Integer
+        Dim ExpectedFields As Integer
+        Dim FieldCount As Integer
 
         Process_T_Message = False
         Delim = ":"
@@ -39,7 +39,7 @@ Partial Public Class ComPorts
                 Select Case myCommandInfo.Arguments(1)
                     Case "s"                                   'Mixed Data messages ,T,s or ,T,S
                         If myCommandInfo.NumOfArg = 2 Then     'Check if the Message contains 2 arguments
-                            TotalMode = 7
+                            ExpectedFields = 7
                             ' InStr is 1-based and returns 0 when ":" is absent. Left then takes
                             ' the header and Mid takes the data. For example,
                             ' "T1S:E,0,18.5,100,030,1,060" gives the header "T1S" and the data
@@ -81,7 +81,7 @@ Partial Public Class ComPorts
                                             End If
                                         End If
                                         MixedData = Mid(MixedData, PosDelim + 1)   'Get rid of the heading
-                                        TotalIndex = TotalIndex + 1
+                                        FieldCount = FieldCount + 1
                                         PosDelim = InStr(MixedData, Delim)
                                         If PosDelim > 0 Then
                                             trimmed = Left(MixedData, PosDelim - 1)  'Count direction
@@ -143,7 +143,7 @@ Partial Public Class ComPorts
 
                                             End If
                                             MixedData = Mid(MixedData, PosDelim + 1)
-                                            TotalIndex = TotalIndex + 1
+                                            FieldCount = FieldCount + 1
                                             PosDelim = InStr(MixedData, Delim)
                                             If PosDelim > 0 Then
                                                 trimmed = Left(MixedData, PosDelim - 1)  'Start flow
@@ -164,11 +164,11 @@ Partial Public Class ComPorts
                                                     End If
                                                 End If
                                                 MixedData = Mid(MixedData, PosDelim + 1)
-                                                TotalIndex = TotalIndex + 1
+                                                FieldCount = FieldCount + 1
                                                 PosDelim = InStr(MixedData, Delim)
                                                 If PosDelim > 0 Then
                                                     trimmed = Left(MixedData, PosDelim - 1)  'Volume limit
-                                                    TotalIndex = TotalIndex + 1
+                                                    FieldCount = FieldCount + 1
                                                     ' MixedData is reused just below to split the unit
                                                     ' string. So the remainder, starting at the
                                                     ' volume-limit field, is parked in CountDirection,
@@ -230,7 +230,7 @@ Partial Public Class ComPorts
                                                         MixedData = Mid(MixedData, PosDelim + 1)
                                                         PosDelim = InStr(MixedData, Delim)
                                                         If PosDelim > 0 Then
-                                                            TotalIndex = TotalIndex + 1
+                                                            FieldCount = FieldCount + 1
                                                             trimmed = Left(MixedData, PosDelim - 1)  'Power-on delay
 
                                                             If TotalizerNum = 1 Then
@@ -253,7 +253,7 @@ Partial Public Class ComPorts
 
                                                             PosDelim = InStr(MixedData, Delim)
                                                             If PosDelim > 0 Then
-                                                                TotalIndex = TotalIndex + 1
+                                                                FieldCount = FieldCount + 1
                                                                 trimmed = Left(MixedData, PosDelim - 1)  'Auto reset mode
 
                                                                 ' Zero or non-numeric text means auto-reset off. Any
@@ -282,7 +282,7 @@ Partial Public Class ComPorts
                                                                 ' comma, so no trailing comma is expected. An empty
                                                                 ' remainder counts as a missing field.
                                                                 If Len(MixedData) > 0 Then
-                                                                    TotalIndex = TotalIndex + 1
+                                                                    FieldCount = FieldCount + 1
                                                                     If TotalizerNum = 1 Then
                                                                         allGiDevices(MainForm.CurDevInd).Total1ARDelay = MixedData
                                                                         If Total1PanelClosed = False Then
@@ -350,7 +350,7 @@ Partial Public Class ComPorts
 
                     Case "E", "D"                      'Parsing as Totalizer #1 is Enable  ,T,1,E
                         If myCommandInfo.NumOfArg = 2 Then
-                            TotalMode = 1
+                            ExpectedFields = 1
                             PosDelim = InStr(Reply, Delim)
                             If PosDelim > 0 Then
                                 trimmed = Left(Reply, PosDelim - 1)
@@ -430,7 +430,7 @@ Partial Public Class ComPorts
                                             End If
                                         End If
 
-                                        TotalIndex = TotalIndex + 1
+                                        FieldCount = FieldCount + 1
                                     Else
                                         Console.WriteLine("Argument#1 is missing")
                                         Return False
@@ -451,9 +451,9 @@ Partial Public Class ComPorts
 
                     Case "c"
                         ' This reply type requires exactly four command arguments. Any other count
-                        ' only logs, leaving TotalIndex at 0 so the final check fails.
+                        ' only logs, leaving FieldCount at 0 so the final check fails.
                         If myCommandInfo.NumOfArg = 4 Then
-                            TotalMode = 2
+                            ExpectedFields = 2
                             PosDelim = InStr(Reply, Delim)
                             If PosDelim > 0 Then
                                 trimmed = Left(Reply, PosDelim - 1)
@@ -472,7 +472,7 @@ Partial Public Class ComPorts
                                         ' comma. Val stops at the first character it cannot read,
                                         ' so "500" and "500;" both give 500.
                                         trimmed = Mid(MixedData, PosDelim + 1)
-                                        TotalIndex = TotalIndex + 1
+                                        FieldCount = FieldCount + 1
                                         ' An empty volume limit returns False at once, leaving the
                                         ' start flow already stored.
                                         If Len(trimmed) > 0 Then
@@ -481,7 +481,7 @@ Partial Public Class ComPorts
                                             Else
                                                 allGiDevices(MainForm.CurDevInd).Total2VolLimit = Val(trimmed)
                                             End If
-                                            TotalIndex = TotalIndex + 1
+                                            FieldCount = FieldCount + 1
                                         Else
                                             Console.WriteLine("Data Field #2 is missing")
                                             Return False
@@ -508,14 +508,14 @@ Partial Public Class ComPorts
                     Case "p"
 
                         If myCommandInfo.NumOfArg = 3 Then      ' ,T,1,P,0,000;10.876
-                            TotalMode = 1
+                            ExpectedFields = 1
                             PosDelim = InStr(Reply, Delim)
                             If PosDelim > 0 Then
                                 trimmed = Left(Reply, PosDelim - 1)
                                 If trimmed = "T1P" Or trimmed = "T2P" Then
                                     MixedData = Mid(Reply, PosDelim + 1)    'Get rid of the heading, Only mode data left
                                     If Len(MixedData) > 0 Then
-                                        TotalIndex = TotalIndex + 1
+                                        FieldCount = FieldCount + 1
                                         If TotalizerNum = 1 Then
                                             ' The power-on delay is stored as the raw text after
                                             ' the colon, without any numeric conversion.
@@ -546,7 +546,7 @@ Partial Public Class ComPorts
 
                     Case "r"                                    ',T,1,R,+22.3456;
                         If myCommandInfo.NumOfArg = 2 Then
-                            TotalMode = 1
+                            ExpectedFields = 1
                             PosDelim = InStr(Reply, Delim)
                             If PosDelim > 0 Then
                                 trimmed = Left(Reply, PosDelim - 1)
@@ -567,7 +567,7 @@ Partial Public Class ComPorts
                                                 Total2Panel.GetInstance.lblToalReading.Text = MixedData
                                             End If
                                         End If
-                                        TotalIndex = TotalIndex + 1
+                                        FieldCount = FieldCount + 1
                                     Else
                                         Console.WriteLine("Argument#1 is missing")
                                         Return False
@@ -588,14 +588,14 @@ Partial Public Class ComPorts
 
                     Case "i"                                    ',T,1,I,030;
                         If myCommandInfo.NumOfArg = 3 Then
-                            TotalMode = 1
+                            ExpectedFields = 1
                             PosDelim = InStr(Reply, Delim)
                             If PosDelim > 0 Then
                                 trimmed = Left(Reply, PosDelim - 1)
                                 If trimmed = "T1I" Or trimmed = "T2I" Then
                                     MixedData = Mid(Reply, PosDelim + 1)    'Get rid of the heading, Only mode data left
                                     If Len(MixedData) > 0 Then
-                                        TotalIndex = TotalIndex + 1
+                                        FieldCount = FieldCount + 1
                                         If TotalizerNum = 1 Then
                                             ' The auto-reset delay is stored as raw text, leading
                                             ' zeros included, for example "030".
@@ -622,14 +622,14 @@ Partial Public Class ComPorts
                         End If
                     Case "a"                                    ',T,1,A,0;
                         If myCommandInfo.NumOfArg = 3 Then
-                            TotalMode = 1
+                            ExpectedFields = 1
                             PosDelim = InStr(Reply, Delim)
                             If PosDelim > 0 Then
                                 trimmed = Left(Reply, PosDelim - 1)
                                 If trimmed = "T1A" Or trimmed = "T2A" Then
                                     MixedData = Mid(Reply, PosDelim + 1)    'Get rid of the heading, Only mode data left
                                     If Len(MixedData) > 0 Then
-                                        TotalIndex = TotalIndex + 1
+                                        FieldCount = FieldCount + 1
                                         ' Same rule as in the full "s" reply: zero or non-numeric
                                         ' text stores False.
                                         If Val(MixedData) = 0.0 Then
@@ -663,7 +663,7 @@ Partial Public Class ComPorts
                     Case "m"                                'T,1,M,U or T,2,M,D Count Up or Count Down
 
                         If myCommandInfo.NumOfArg = 3 Then
-                            TotalMode = 1
+                            ExpectedFields = 1
                             PosDelim = InStr(Reply, Delim)
                             If PosDelim > 0 Then
                                 trimmed = Left(Reply, PosDelim - 1)
@@ -677,7 +677,7 @@ Partial Public Class ComPorts
                                         Else
                                             allGiDevices(MainForm.CurDevInd).Total2CountDirection = MixedData
                                         End If
-                                        TotalIndex = TotalIndex + 1
+                                        FieldCount = FieldCount + 1
                                     Else
                                         Console.WriteLine("Data Field #1 is missing")
                                         Return False
@@ -697,10 +697,10 @@ Partial Public Class ComPorts
 
                     Case "z"                                   'Message can be 'T1Z' or 'T2Z'
                         If myCommandInfo.NumOfArg = 2 Then
-                            TotalMode = 0
+                            ExpectedFields = 0
                             ' A bare "T1Z" or "T2Z" is the reset acknowledgement and zeroes both
                             ' the stored and the shown reading. This path counts no field, so with
-                            ' TotalMode = 0 it returns True. A reply with data after ":" counts
+                            ' ExpectedFields = 0 it returns True. A reply with data after ":" counts
                             ' one field and therefore returns False, even though it is handled.
                             If Reply = "T1Z" Or Reply = "T2Z" Then
                                 If TotalizerNum = 1 Then
@@ -731,10 +731,10 @@ Partial Public Class ComPorts
                                                     RaiseEvent UserInterfaceData("DisplayStatus", "Can Not Reset! Totalizer #2 is LOCKED", Color.Red)
                                                 End If
                                             End If
-                                            TotalIndex = TotalIndex + 1
+                                            FieldCount = FieldCount + 1
                                         Else
                                             Console.WriteLine("Argument#1 is missing")
-                                            ' This explicit Return False is needed. TotalMode is 0
+                                            ' This explicit Return False is needed. ExpectedFields is 0
                                             ' for this reply type, so falling through to the final
                                             ' check would report success.
                                             Return False
@@ -745,7 +745,7 @@ Partial Public Class ComPorts
                                     End If
                                 Else
                                     Console.WriteLine("Delimiter ':' is missing")
-                                    ' Return False here for the same reason: with TotalMode = 0,
+                                    ' Return False here for the same reason: with ExpectedFields = 0,
                                     ' the final comparison alone would give True.
                                     Return False
 
@@ -758,7 +758,7 @@ Partial Public Class ComPorts
 
                     Case "b"                                   'Message can be 'T1B' or 'T2B'
                         If myCommandInfo.NumOfArg = 2 Then
-                            TotalMode = 0
+                            ExpectedFields = 0
                             ' A bare "T1B" or "T2B" means the restore finished. Panel 1 gets
                             ' RestoreCompleted set and its Timer1 started. Panel 2 only gets the
                             ' flag set; no timer is started here.
@@ -790,10 +790,10 @@ Partial Public Class ComPorts
                                                     RaiseEvent UserInterfaceData("DisplayStatus", "Can Not Restore! Totalizer #2 is LOCKED", Color.Red)
                                                 End If
                                             End If
-                                            TotalIndex = TotalIndex + 1
+                                            FieldCount = FieldCount + 1
                                         Else
                                             Console.WriteLine("Argument#1 is missing")
-                                            ' As with reset, TotalMode is 0 here, so only this
+                                            ' As with reset, ExpectedFields is 0 here, so only this
                                             ' Return False keeps the result False.
                                             Return False
                                         End If
@@ -804,7 +804,7 @@ Partial Public Class ComPorts
                                 Else
                                     Console.WriteLine("Delimiter ':' is missing")
                                     ' Without this Return False, a reply with no ":" would pass
-                                    ' the final check, because TotalIndex and TotalMode are both
+                                    ' the final check, because FieldCount and ExpectedFields are both
                                     ' 0.
                                     Return False
 
@@ -821,9 +821,9 @@ Partial Public Class ComPorts
                 Console.WriteLine("Wrong value of arguments #0")
         End Select
 
-        ' The result is True exactly when TotalIndex equals the TotalMode set by the matched reply
+        ' The result is True exactly when FieldCount equals the ExpectedFields set by the matched reply
         ' type. Both start at 0.
-        If TotalIndex = TotalMode Then
+        If FieldCount = ExpectedFields Then
             Process_T_Message = True
         End If
 

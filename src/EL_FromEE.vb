@@ -84,12 +84,12 @@ Public Class EL_FromEE
 
         ' The end index itself is still requested, so the range is inclusive.
         If EL_Index <= CInt(NumericUpDown2.Value) Then
-            Dim Prog_Var As Integer
+            Dim Percent As Integer
             ' The percentage is the current index over the number of indexes up to the end index,
             ' so a range that starts above zero does not begin at 0 %. For example, index 50 with
             ' end index 200 shows 25 %.
-            Prog_Var = CInt(CDbl(EL_Index / (NumericUpDown2.Value + 1)) * 100.0)
-            Label3.Text = Prog_Var & " %"
+            Percent = CInt(CDbl(EL_Index / (NumericUpDown2.Value + 1)) * 100.0)
+            Label3.Text = Percent & " %"
             'here send request for events msg and increment index for EL mem
             ComPorts.SendComandToTxQueue("sl,r," & EL_Index)
             EL_Index = EL_Index + 1

@@ -14,7 +14,7 @@ Partial Public Class FUC_Panel
         InitializeComponent()
     End Sub
 
-    Private Sub FindDirectories_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub FUC_Panel_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.SuspendLayout()
 
         GroupBox2.Name = "General Settings"
@@ -56,18 +56,18 @@ Partial Public Class FUC_Panel
 
     Private Sub ExececuteMethodButton_Click(sender As System.Object, e As System.EventArgs) Handles ExececuteMethodButton.Click
         Dim NumberOfParametersToBeWritten As Integer = 0
-        Dim US1 As String
+        Dim NewValue As String
         If RadioButton1.Checked Then
-            US1 = "M"
+            NewValue = "M"
         Else
-            US1 = "C"
+            NewValue = "C"
         End If
         '======================================================================================= MODE
-        If ComPorts.allGiDevices(MainForm.CurDevInd).DeviceFunction <> US1 Then
+        If ComPorts.allGiDevices(MainForm.CurDevInd).DeviceFunction <> NewValue Then
             ' Only the changed function is sent; the set point box is editable only for a
             ' controller.
-            ComPorts.SendComandToTxQueue("df," & US1)
-            If US1 = "M" Then
+            ComPorts.SendComandToTxQueue("df," & NewValue)
+            If NewValue = "M" Then
                 TextBox3P.Enabled = False
             Else
                 TextBox3P.Enabled = True
@@ -80,8 +80,8 @@ Partial Public Class FUC_Panel
         If Val(TextBox3P.Text) / 100 <> Val(ComPorts.allGiDevices(MainForm.CurDevInd).SavedSetPoint) Then
             ' Accepts 0 up to but not including 150; a rejected value is not sent and not counted.
             If Val(TextBox3P.Text) >= 0 And Val(TextBox3P.Text) < 150 Then
-                US1 = (Val(TextBox3P.Text) / 100).ToString(Globalization.CultureInfo.InvariantCulture)
-                ComPorts.SendComandToTxQueue("mw,34," + US1)
+                NewValue = (Val(TextBox3P.Text) / 100).ToString(Globalization.CultureInfo.InvariantCulture)
+                ComPorts.SendComandToTxQueue("mw,34," + NewValue)
                 NumberOfParametersToBeWritten = NumberOfParametersToBeWritten + 1
 
             Else

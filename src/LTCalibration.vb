@@ -213,7 +213,7 @@ Public Class LTCalibration
 
     Private Sub cmbVolUnits_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbVolUnits.SelectedIndexChanged
         Dim i As Integer
-        Dim volunitsPassive As String
+        Dim volUnitsText As String
         Dim srchVar = " "
 
         If (cmbVolUnits.SelectedIndex >= 0) Then
@@ -222,9 +222,9 @@ Public Class LTCalibration
                 ' The label shows only the text before the first blank.
                 i = InStr(cmbVolUnits.SelectedItem.ToString, srchVar)
                 If (i > 0) Then
-                    volunitsPassive = Strings.Left(cmbVolUnits.SelectedItem.ToString, i - 1)
+                    volUnitsText = Strings.Left(cmbVolUnits.SelectedItem.ToString, i - 1)
                     SendComandToTxQueue("u," + cmbVolUnits.SelectedItem.ToString)
-                    lblEU.Text = volunitsPassive
+                    lblEU.Text = volUnitsText
                 Else
                     SendComandToTxQueue("u," + cmbVolUnits.SelectedItem.ToString)
                     lblEU.Text = cmbVolUnits.SelectedItem.ToString

@@ -298,7 +298,7 @@ Partial Class MainForm
                     rowIndex = CInt((focused.TabIndex - 50) / 4)
                     devIndex = AllPIDevIndexes(rowIndex)
                     ' When the box is empty, Enter records no request and the key is passed on.
-                    If Len(SetPoint(rowIndex).Text.ToString()) > 0 Then
+                    If Len(SetPoint(rowIndex).Text) > 0 Then
                         AllPI_SP_Index = devIndex
                         strAllPI_SP_Address = ComPorts.allGiDevices(devIndex).RS485Address
                         ' Val reads only the leading number, so "12.5.3" is sent as 12.5.
@@ -323,7 +323,7 @@ Partial Class MainForm
         Dim keyCode As Integer = Asc(e.KeyChar)
         If Not IsNumeric(Chr(keyCode)) And Not (keyCode = 8) And Not (keyCode = 46) Then
             If keyCode = 13 Then
-                If Len(SetPoint(0).Text.ToString()) > 0 Then
+                If Len(SetPoint(0).Text) > 0 Then
                     ' The stored set point is updated before the "s," command is built from it, so
                     ' the command carries the new value.
                     ComPorts.allPiDevices(CurDevInd).SetPoint = CStr(Val(SetPoint(0).Text))

@@ -28,7 +28,7 @@ Public Class TempAlarmPanel : Inherits TaskPanelBase
 
     End Sub
 
-    Private Sub FindDirectories_Load(ByVal sender As System.Object, _
+    Private Sub TempAlarmPanel_Load(ByVal sender As System.Object, _
                                        ByVal e As System.EventArgs) Handles MyBase.Load
         Me.SuspendLayout()
 
@@ -120,11 +120,7 @@ Public Class TempAlarmPanel : Inherits TaskPanelBase
 
             If CheckBox3.Checked <> allGiDevices(MainForm.CurDevInd).TempAlarmLatch Then
 
-                ' IsInLimits is reused here to hold the latch state, since the limit check has
-                ' already passed.
-                IsInLimits = CheckBox3.Checked
-
-                If IsInLimits = True Then
+                If CheckBox3.Checked = True Then
                     ChangedStatus = "1"
                 Else
                     ChangedStatus = "0"
